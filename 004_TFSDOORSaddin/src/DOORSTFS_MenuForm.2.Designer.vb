@@ -1,0 +1,56 @@
+Partial Class DOORSTFS_MenuForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DOORSTFS_TabControl As TabControl
+    Friend WithEvents TFSTabPage As TabPage
+    Friend WithEvents CreateLinkTabPage As TabPage
+    Friend WithEvents DOORSTFSTab_ToolTip As ToolTip
+    Friend WithEvents TFSTab_SynchOptions As GroupBox
+    Friend WithEvents TFSTab_SynchAllWorkItems As RadioButton
+    Friend WithEvents TFSTab_SynchSelectedWorkItem As RadioButton
+    Friend WithEvents CreateTaskTabPage As TabPage
+    Friend WithEvents CreateLinkTab_Direction As GroupBox
+    Friend WithEvents CreateLinkTab_DOORSToTFS As RadioButton
+    Friend WithEvents CreateLinkTab_TFSToDOORS As RadioButton
+    Friend WithEvents CreateLinkTab_ItemsToLink As GroupBox
+    Friend WithEvents CreateLinkTab_AllItems As RadioButton
+    Friend WithEvents CreateLinkTab_SelectedItems As RadioButton
+    Friend WithEvents CreateLinkTab_CurrentItem As RadioButton
+    Friend WithEvents DOORSTFS_Close As Button
+    Friend WithEvents DOORSTFS_ProgressBar As ProgressBar
+    Friend WithEvents DOORSTFS_Progress As TextBox
+    Friend WithEvents DOORSTFS_Start As Button
+    Friend WithEvents TFSTab_QueryResult As GroupBox
+    Friend WithEvents TFSTab_Document As Label
+    Friend WithEvents TFSTab_Selected As Label
+    Friend WithEvents TFSTab_WorkItems As Label
+    Friend WithEvents TFSTab_SelectedWorkitems As TextBox
+    Friend WithEvents TFSTab_TotalWorkItems As TextBox
+    Friend WithEvents TFSTab_ActiveDocumentName As TextBox
+    Friend WithEvents TFSTab_SynchCurrentWorkItem As RadioButton
+    Friend WithEvents CreateTaskTab_DOORSObjectsSelected As GroupBox
+    Friend WithEvents CreateTaskTab_AllObjects As RadioButton
+    Friend WithEvents CreateTaskTab_SelectedObjects As RadioButton
+    Friend WithEvents CreateTaskTab_CurrentObject As RadioButton
+    Friend WithEvents CreateTaskTab_TaskCreated As GroupBox
+    Friend WithEvents CreateTaskTab_MultipleTasks As RadioButton
+    Friend WithEvents CreateTaskTab_SingleTask As RadioButton
+    Friend WithEvents CreateTaskTab_NumberofTaskToCreate As NumericUpDown
+    Friend WithEvents CreateTaskTab_MakeLinks As CheckBox
+    Friend WithEvents DOORSTFS_Information As TextBox
+    Friend WithEvents DOORSTFS_Cancel As Button
+    Friend WithEvents DOORSTFS_AlwaysOnTop As CheckBox
+    Friend WithEvents DragDropTabPage As TabPage
+    Friend WithEvents DragDrop_WorkItemList As ListView
+    Friend WithEvents ID As ColumnHeader
+    Friend WithEvents Title As ColumnHeader
+    Friend WithEvents Separator As GroupBox
+    Friend WithEvents ConfigureSchedulerTabPage As TabPage
+    Friend WithEvents TFSPanel As Panel
+    Friend WithEvents TFS_Password As Label
+    Friend WithEvents TFS_Url As Label
+    Friend WithEvents TFSCredentials As Label
+    Friend WithEvents TFSUserName As TextBox
+    Friend WithEvents TFSUrl As TextBox
+    Friend WithEvents TFSFinish As Button
+End Class
