@@ -339,8 +339,8 @@ Public Class TFSDOORS_ComClass
                     ' IsDeleted or CanWrite attribute throws and ends the run in the outer
                     ' handler.
                     If Not (attributeCollection Is Nothing) Then
-                        isDeleted = Convert.ToBoolean(attributeCollection.Item("IsDeleted").Value)
-                        canWrite = Convert.ToBoolean(attributeCollection.Item("CanWrite").Value)
+                        isDeleted = Convert.ToBoolean(attributeCollection.ItemOf("IsDeleted").Value)
+                        canWrite = Convert.ToBoolean(attributeCollection.ItemOf("CanWrite").Value)
 
                         totalWorkItemCount = totalWorkItemCount + 1
                     End If
@@ -349,14 +349,14 @@ Public Class TFSDOORS_ComClass
                         tempWokItem = CreateTask(doorsWorkItem)
                         ' Or does not short-circuit, so every writable object gets its link
                         ' attempted. The run reports success if at least one link was made.
-                        link = link Or CreateLink(tempWokItem, doorsWorkItem.Attributes.Item("URL").Value)
+                        link = link Or CreateLink(tempWokItem, doorsWorkItem.Attributes.ItemOf("URL").Value)
                     Else
                         If isDeleted Then
                             ' errorMessage accumulates, so each log entry repeats every earlier
                             ' skipped object.
-                            errorMessage = errorMessage & "DOORS Object is Soft deleted for the DOORS Url : " & Convert.ToString(attributeCollection.Item("URL").Value) & vbCrLf
+                            errorMessage = errorMessage & "DOORS Object is Soft deleted for the DOORS Url : " & Convert.ToString(attributeCollection.ItemOf("URL").Value) & vbCrLf
                         Else
-                            errorMessage = errorMessage & "No Write Access to DOORS Url : " & Convert.ToString(attributeCollection.Item("URL").Value) & vbCrLf
+                            errorMessage = errorMessage & "No Write Access to DOORS Url : " & Convert.ToString(attributeCollection.ItemOf("URL").Value) & vbCrLf
                         End If
 
                         _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
@@ -406,8 +406,8 @@ Public Class TFSDOORS_ComClass
         ' back to empty parts, down to ": ".
         For Each item In doorsWorkItemData.ChildNodes
             attributeCollection = item.Attributes
-            attributeName = attributeCollection.Item("Name").Value
-            attributeValue = attributeCollection.Item("Value").Value
+            attributeName = attributeCollection.ItemOf("Name").Value
+            attributeValue = attributeCollection.ItemOf("Value").Value
             If (attributeName.Equals("Object Id")) Then value = attributeValue
             If (attributeName.Equals("Module")) Then title = attributeValue
         Next
@@ -471,7 +471,7 @@ Public Class TFSDOORS_ComClass
         Dim linkCreationSuccess As Boolean = False
         Dim result As String = String.Empty
         ' The link uses the URL attribute from the requirement info root, not the url argument.
-        Dim doorsUrl As String = xmlDocument.DocumentElement.Attributes.Item("URL").Value.ToString()
+        Dim doorsUrl As String = xmlDocument.DocumentElement.Attributes.ItemOf("URL").Value.ToString()
 
         Try
             'Create an instance of LinkCreation and call the CreateWorkItem method

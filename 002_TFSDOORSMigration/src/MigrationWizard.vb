@@ -240,8 +240,8 @@ Public Class MigrationWizard
     Private Sub ConectToDOORS()
         Dim ConnResult As String = Nothing
         Try
-            ' Late-bound COM creation of the DOORS DXL automation object by class ID.
-            DOORSTypeLibrary = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5B833C90-FC9E-11CE-9EFC-524153480001")))
+            ' Creates the DOORS DXL automation object.
+            DOORSTypeLibrary = New DoorsTypeLibrary.DoorsDXL
             ConnResult = DOORSTypeLibrary.result
             Do While ConnResult.Equals("OK")
                 ConnResult = DOORSTypeLibrary.result

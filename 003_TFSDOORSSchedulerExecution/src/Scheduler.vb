@@ -53,7 +53,7 @@ Public Module Scheduler
 
         'assigns the directory info of each folder
         Dim folder As New DirectoryInfo(ExecutionPlan.ReadSchedulerInfoFilePath())
-        Return folder.Parent.FullName + "ScheduleledTasks.txt"
+        Return Path.Combine(folder.Parent.FullName, "ScheduleledTasks.txt")
     End Function
 
 

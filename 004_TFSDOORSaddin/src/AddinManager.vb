@@ -4,6 +4,7 @@ Imports System.Reflection.MethodBase
 Imports System.Resources
 Imports System.Xml
 Imports EnvDTE
+Imports Windows = System.Windows
 Imports EnvDTE80
 Imports Microsoft.TeamFoundation.WorkItemTracking.Client
 Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking
@@ -155,7 +156,7 @@ Partial Public Class AddinManager
                 Throw New AddinException(TFS_Doors_ErrorCode.TFSClosedException, _resourceManager.GetString("TFSSERVERCONNECTIONERROR"))
             End If
         Finally
-            witTrackingdoc.Release(Me)
+            If witTrackingdoc IsNot Nothing Then witTrackingdoc.Release(Me)
         End Try
         TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.TEAMPROJECTCOLLECTIONSUCCESS)
         Return teamProjectCollection
@@ -249,7 +250,7 @@ Partial Public Class AddinManager
             End If
             Throw New AddinException(TFS_Doors_ErrorCode.WorkItemDocumentException, _resourceManager.GetString("ADDINMANAGERERROR3"))
         Finally
-            activeDocument.Release(Me)
+            If activeDocument IsNot Nothing Then activeDocument.Release(Me)
         End Try
         TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.GETACTIVEDOCUMENTSUCCESS)
         Return activeDocument

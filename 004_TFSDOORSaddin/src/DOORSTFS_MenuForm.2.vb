@@ -1,5 +1,6 @@
 Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking
 Imports EnvDTE
+Imports Windows = System.Windows
 Imports Microsoft.TeamFoundation.Client
 Imports System.ComponentModel
 Imports Microsoft.VisualStudio.TeamFoundation

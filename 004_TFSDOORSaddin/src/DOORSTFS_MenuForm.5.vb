@@ -187,7 +187,7 @@ Partial Public Class DOORSTFS_MenuForm
     ''' <remarks></remarks>
     Private Function IsValidTFSUrlFormat(ByVal tfsUrl As String) As Boolean
         Dim regEx As String = "^(http|https)://[A-Za-z0-9 -]+:[0-9]+/[A-Za-z0-9 -]+/[A-Za-z0-9-_][A-Za-z0-9- _]*[A-Za-z0-9-_]"
-        Dim match As Match = Regex.Match(tfsUrl, regEx)
+        Dim match As Match = System.Text.RegularExpressions.Regex.Match(tfsUrl, regEx)
         If match.Success Then
 
             ' Checking whether total tfs url format else the matched part

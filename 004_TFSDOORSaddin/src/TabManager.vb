@@ -13,6 +13,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Imports EnvDTE
+Imports Windows = System.Windows
 Imports EnvDTE80
 Imports System
 ''' <summary>
