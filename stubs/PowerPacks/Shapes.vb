@@ -135,7 +135,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
         ''' </summary>
         Friend MustOverride Sub Draw(ByVal graphics As Graphics)
 
-
         ''' <summary>
         ''' Lets the container redraw after a change.
         ''' </summary>

@@ -1,0 +1,50 @@
+Imports Microsoft.TeamFoundation.Client
+Imports Microsoft.TeamFoundation.WorkItemTracking.Client
+Imports Microsoft.TeamFoundation.WorkItemTracking.Controls
+
+''' <summary>
+''' Does the part of the TFS work item form for one custom control: opens a work item, creates the
+''' control, binds it to the work item and shows it in a window whose Save flushes the control and
+''' saves the work item.
+''' Usage: WorkItemForm.exe &lt;work item id&gt; [&lt;control type, assembly-qualified&gt;]
+''' </summary>
+Public Module WorkItemFormHost
+
+#Region "Constants"
+    Private Const CollectionUrl As String = "http://localhost:8080/tfs/DefaultCollection"
+    Private Const DefaultControlType As String = "TFS_DOORS_SchedulerTabControl.SchedulerControl, TFS_DOORS_SchedulerTabControl"
+#End Region
+
+#Region "Entry Point"
+    ''' <summary>
+    ''' Opens the work item given on the command line and shows the chosen control bound to it.
+    ''' </summary>
+    ''' <param name="args">Work item id, then optionally the control's assembly-qualified type name.</param>
+    Public Sub Main(ByVal args() As String)
+        Application.EnableVisualStyles()
+        Dim store As New WorkItemStore(New TfsTeamProjectCollection(New Uri(CollectionUrl)))
+        Dim workItem As WorkItem = store.GetWorkItem(Integer.Parse(args(0)))
+        Dim controlType As Type = Type.GetType(If(args.Length > 1, args(1), DefaultControlType), True)
+
+        ' The form's sequence: create, site, bind, load.
+        Dim control As Control = CType(Activator.CreateInstance(controlType), Control)
+        Dim workItemControl As IWorkItemControl = CType(control, IWorkItemControl)
+        workItemControl.SetSite(New System.ComponentModel.Design.ServiceContainer())
+        workItemControl.WorkItemDatasource = workItem
+        workItemControl.InvalidateDatasource()
+
+        Dim form As New Form With {.Text = workItem.Type.Name & " " & workItem.Id & ": " & workItem.Title, .Width = 1000, .Height = 340}
+        Dim toolBar As New ToolStrip()
+        toolBar.Items.Add("Save Work Item", Nothing,
+            Sub()
+                workItemControl.FlushToDatasource()
+                workItem.Save()
+            End Sub)
+        control.Dock = DockStyle.Fill
+        form.Controls.Add(control)
+        form.Controls.Add(toolBar)
+        Application.Run(form)
+    End Sub
+#End Region
+
+End Module
