@@ -11,7 +11,7 @@ set +e
 mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -noshadow -xml "$work/results.xml"
 rc=$?
 set -e
-passed=$(grep -o 'result="Pass"' "$work/results.xml" | wc -l)
-failed=$(grep -o 'result="Fail"' "$work/results.xml" | wc -l)
+passed=$(grep -o 'result="Pass"' "$work/results.xml" | wc -l || true)
+failed=$(grep -o 'result="Fail"' "$work/results.xml" | wc -l || true)
 echo "$passed passed, $failed failed"
 exit $rc

@@ -4,6 +4,7 @@ Imports TFS_DOORS_addin
 Imports Microsoft.TeamFoundation.Client
 Imports Microsoft.TeamFoundation.WorkItemTracking.Client
 Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking
+Imports Link = Microsoft.TeamFoundation.WorkItemTracking.Client.Link
 
 
 ''' <summary>

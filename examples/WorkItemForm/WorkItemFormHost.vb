@@ -33,7 +33,7 @@ Public Module WorkItemFormHost
         workItemControl.WorkItemDatasource = workItem
         workItemControl.InvalidateDatasource()
 
-        Dim form As New Form With {.Text = workItem.Type.Name & " " & workItem.Id & ": " & workItem.Title, .Width = 1000, .Height = 340}
+        Dim form As New Form With {.Text = workItem.Type.Name & " " & workItem.Id & ": " & workItem.Title, .Width = 1250, .Height = 340}
         Dim toolBar As New ToolStrip()
         toolBar.Items.Add("Save Work Item", Nothing,
             Sub()
