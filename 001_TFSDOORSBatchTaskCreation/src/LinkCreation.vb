@@ -156,6 +156,7 @@ Public Class LinkCreation
                 ' holds the proxy's absolute URI, which ties this hyperlink to its proxy.
                 If linkStatus Then
                     linkStatus = DOORSProxyWITClassObject.SetData(xmlDocument.DocumentElement, errorMessage)
+                    DOORSProxyWITClassObject.ProxyWorkItem.Save()
                     link.Comment = DOORSProxyWITClassObject.ProxyWorkItem.Uri.AbsoluteUri
                 End If
 

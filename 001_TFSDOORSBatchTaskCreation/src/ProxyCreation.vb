@@ -176,8 +176,6 @@ Public Class ProxyCreation
                 _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), ex.Message)
             End If
         End Try
-        ' Save work item
-        _proxyWorkItem.Save()
 
         Return doorsProxyCreationStatus
 

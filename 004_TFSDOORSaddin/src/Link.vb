@@ -163,14 +163,14 @@ Public Class Link
         Dim errorMessage As String = String.Empty
         Try
             If Not _doorsClassObject.IsExternalLinkAvailable(GetTargetUrl(), GetWorkItemUrl(_sourceWorkItem), errorMessage) Or errorMessage.Length > 0 Then
-                _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.EXCEPTIONWHILENEVIGATING + " " + errorMessage)
+                _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.EXCEPTIONWHILENEVIGATING + errorMessage)
                 Throw New AddinException(TFS_Doors_ErrorCode.DXLException, errorMessage)
             End If
         Catch ex As Exception
             If TypeOf (ex) Is AddinException Then
                 Throw
             End If
-            _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.EXCEPTIONWHILENEVIGATING + " " + ex.Message)
+            _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.EXCEPTIONWHILENEVIGATING + ex.Message)
             Throw New AddinException(TFS_Doors_ErrorCode.DXLException, ex.Message)
         End Try
     End Sub
@@ -186,7 +186,7 @@ Public Class Link
     ''' <param name="teamProjectCollection">The collection of the work item</param>
     ''' <param name="xmlDocument">The object as DOORS describes it: attributes Name/Value as children of the root</param>
     ''' <param name="results">Ignore when the object could not be read; the proxy then gets no attributes</param>
-    ''' <param name="suppressionOn">True to show no message box</param>
+    ''' <param name="suppressionOn">True when the caller shows no message box</param>
     ''' <param name="errorMessage">The reason when the link was not created</param>
     ''' <returns>True when the proxy was saved and the hyperlink added</returns>
     Public Function CreateLink(ByVal url As String, ByVal documentService As DocumentService, ByVal workItem As WorkItem, ByVal teamProjectCollection As TfsTeamProjectCollection,
@@ -196,7 +196,7 @@ Public Class Link
         Dim areaPath As String = PROXY_AREA
         ' Without the registered hyperlink type no proxy is made.
         If workItem.Store.RegisteredLinkTypes(HYPERLINK_TYPE) Is Nothing Then
-            errorMessage = My.Resources.CREATELINKERROR1 + " " + HYPERLINK_TYPE
+            errorMessage = My.Resources.CREATELINKERROR3 + " " + HYPERLINK_TYPE
             _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
             Return False
         End If
@@ -204,10 +204,6 @@ Public Class Link
             proxy = New WorkItem(workItem.Project.WorkItemTypes(PROXY_WORK_ITEM_TYPE))
             ' Without a Doors area the proxy goes into the project's root area.
             If workItem.Project.FindNodeInSubTree(PROXY_AREA, Node.TreeType.Area) Is Nothing Then
-                _addinManager.WriteWarningLogMessage(MethodBase.GetCurrentMethod(), My.Resources.AREAPATHERROR + " " + workItem.Project.Name + PROXY_AREA)
-                If Not suppressionOn Then
-                    MessageBox.Show(My.Resources.AREAPATHERROR + " " + workItem.Project.Name + PROXY_AREA, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                End If
                 areaPath = String.Empty
             End If
             proxy.AreaPath = workItem.Project.Name + areaPath
@@ -226,7 +222,7 @@ Public Class Link
             hyperlink.Comment = proxy.Uri.AbsoluteUri
             workItem.Links.Add(hyperlink)
         Catch ex As Exception
-            errorMessage = My.Resources.CREATELINKERROR2 + " " + url + " " + ex.Message
+            errorMessage = My.Resources.CREATELINKERROR1 + " " + My.Resources.CREATELINKERROR2 + " " + url + My.Resources.COLON + ex.Message
             _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
             Return False
         End Try
@@ -345,7 +341,7 @@ Public Class Link
             Return True
         Catch ex As Exception
             errorMessage = ex.Message
-            _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.SYNCHRONIZINGDATA + " " + url + " " + My.Resources.EXCEPTION + " " + ex.Message)
+            _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), My.Resources.SYNCHRONIZINGDATA + " " + url + " " + My.Resources.EXCEPTION + ex.Message)
             Return False
         End Try
     End Function

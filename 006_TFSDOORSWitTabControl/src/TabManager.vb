@@ -12,6 +12,7 @@ Imports WorkItemDocument = Microsoft.VisualStudio.TeamFoundation.WorkItemTrackin
 Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking.DocumentService
 
 Imports Microsoft.TeamFoundation.Client
+Imports Link = TFS_DOORS_addin.Link
 
 
 Public Class TabManager
@@ -157,7 +158,7 @@ Public Class TabManager
     ' exception.
     Try
 
-      Dim dte As EnvDTE.DTE = CType(serviceProvider.GetService(Type.GetType("EnvDTE.DTE")), EnvDTE.DTE)
+      Dim dte As EnvDTE.DTE = CType(serviceProvider.GetService(GetType(EnvDTE.DTE)), EnvDTE.DTE)
 
       tempObject = dte.GetObject(TFS_DOCUMENT_SERVICE)
       If (tempObject IsNot Nothing) Then

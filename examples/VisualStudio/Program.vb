@@ -1,0 +1,30 @@
+Imports Extensibility
+Imports TFS_DOORS_addin
+
+''' <summary>
+''' Visual Studio loading the DOORS TFS add-in: it creates the add-in's class (ProgID
+''' TFS_DOORS_addin.Connect), connects it for user interface setup, and the user picks the add-in's
+''' Tools menu command; while its window is open Visual Studio runs the message loop, and when the
+''' window is closed Visual Studio shuts down and unloads the add-in.
+''' Usage: VisualStudio.exe [work item id ...] (the work items selected in the query results;
+''' default 1)
+''' </summary>
+Public Module Program
+
+    Public Const CommandName As String = VisualStudio.ProgID + ".TFS_DOORS_addin"
+
+    Public Sub Main(ByVal args() As String)
+        Dim custom As Array = New Object() {}
+        Application.EnableVisualStyles()
+        Dim host As New VisualStudio(If(args.Length > 0, Array.ConvertAll(args, AddressOf Integer.Parse), New Integer() {1}))
+        Dim addin As New Connect()
+        addin.OnConnection(host.DTE, ext_ConnectMode.ext_cm_UISetup, host.AddIn, custom)
+        host.ExecuteCommand(addin, CommandName)
+        Dim window As Form = Application.OpenForms("DOORSTFS_MenuForm")
+        If window IsNot Nothing Then
+            Application.Run(New ApplicationContext(window))
+        End If
+        addin.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)
+    End Sub
+
+End Module
