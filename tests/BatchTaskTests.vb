@@ -119,7 +119,7 @@ Public Class BatchTaskTests
         _batchTasks.CreateBatchTasks()
         Assert.True(SpinWait.SpinUntil(Function() _batchTasks.ProgressStatus, 10000))
         If action IsNot Nothing Then action()
-        For attempt As Integer = 1 To 300
+        For attempt As Integer = 1 To 100
             Thread.Sleep(100)
             Try
                 Dim results = XElement.Load(databasePath).Descendants("BatchTaskResult")

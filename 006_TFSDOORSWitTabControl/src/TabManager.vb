@@ -851,12 +851,12 @@ Public Class TabManager
               ' The attribute text converts to Boolean implicitly: "True", "False" or a number,
               ' where "0" is False. Other text throws InvalidCastException, and a missing
               ' attribute throws NullReferenceException.
-              canWriteLink = attributes.Item("CanWrite").Value
-              deletedObject = attributes.Item("IsDeleted").Value
+              canWriteLink = attributes.ItemOf("CanWrite").Value
+              deletedObject = attributes.ItemOf("IsDeleted").Value
 
               ' doorsUrl is ByRef, so a URL taken from the XML also reaches the caller.
               If (doorsUrl.Length = 0) Then
-                  doorsUrl = attributes.Item("URL").Value
+                  doorsUrl = attributes.ItemOf("URL").Value
               End If
           End If
 
@@ -1115,8 +1115,8 @@ Public Class TabManager
                       ' xmlDocument is reused, and LoadXml replaces its previous content.
                       xmlDocument.LoadXml(doorsInfo)
                       attributes = xmlDocument.DocumentElement.Attributes
-                      canWriteLink = attributes.Item("CanWrite").Value
-                      deletedObject = attributes.Item("IsDeleted").Value
+                      canWriteLink = attributes.ItemOf("CanWrite").Value
+                      deletedObject = attributes.ItemOf("IsDeleted").Value
 
                       ' Read in the DOORS Link and...
                       ' determine if user has WRITE LINK option based on rights or Not

@@ -60,15 +60,17 @@ Module Program
         End Select
 
         ' DOORS waits for tfs_BatchTaskResult, which the DOORS stand-in records in its database.
+        Dim results As XmlNodeList = GetBatchTaskResults()
         For attempt As Integer = 1 To 600
-            If GetBatchTaskResults().Count > resultCount Then Exit For
+            If results.Count > resultCount Then Exit For
             Thread.Sleep(100)
+            results = GetBatchTaskResults()
         Next
-        If GetBatchTaskResults().Count = resultCount Then
+        If results.Count = resultCount Then
             Answer("tfs_BatchTaskResult", "none within a minute")
             Return 1
         End If
-        Answer("tfs_BatchTaskResult", GetBatchTaskResults().Item(resultCount).InnerText)
+        Answer("tfs_BatchTaskResult", results.Item(resultCount).InnerText)
         Return 0
     End Function
 
