@@ -155,6 +155,10 @@ Namespace DoorsTypeLibrary
                     For Each attributeName As String In New String() {"Object Id", "Object Heading", "Object Text", "Module"}
                         AddNameValue(row, attributeName, GetObjectAttribute(objectElement, attributeName))
                     Next
+                    ' The row also carries the attributes under the TFS field names of the mapping.
+                    For Each mapping As XmlElement In GetConfigurationModule(database).SelectNodes("AttributeMap")
+                        AddNameValue(row, mapping.GetAttribute("Field"), GetObjectAttribute(objectElement, mapping.GetAttribute("Attribute")))
+                    Next
                     root.AppendChild(row)
                 End If
             Next
