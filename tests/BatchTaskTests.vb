@@ -12,15 +12,12 @@ Imports Xunit
 ''' the batch over the current module, the connection errors it answers and the end of a run.
 ''' </summary>
 Public Class BatchTaskTests
-    Implements IDisposable
 
     Private Const TfsUrl As String = "http://localhost:8080/tfs/DefaultCollection"
     ' The DOORS session: its result string carries the input and the answers.
     Private ReadOnly _doors As New DoorsTypeLibrary.DoorsDXL()
     Private ReadOnly _batchTasks As New TFSDOORS_ComClass()
     Private ReadOnly _messages As New ResourceManager("TFS_DOORS_BatchTaskCreation.BatchTaskResources", GetType(TFSDOORS_ComClass).Assembly)
-    ' Trace listeners there before the test; the log of the part adds its own and never closes it.
-    Private ReadOnly _listeners As New List(Of TraceListener)(Trace.Listeners.Cast(Of TraceListener)())
 
     Public Sub New()
         Sample.Reset()
@@ -132,13 +129,6 @@ Public Class BatchTaskTests
         Next
         Return Nothing
     End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each listener As TraceListener In Trace.Listeners.Cast(Of TraceListener)().Except(_listeners).ToList()
-            listener.Close()
-            Trace.Listeners.Remove(listener)
-        Next
-    End Sub
 
 #End Region
 

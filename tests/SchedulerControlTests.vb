@@ -24,10 +24,6 @@ Public Class SchedulerControlTests
     Private ReadOnly _schedulePath As String = Scheduling.ExecutionPlan.ReadSchedulerInfoFilePath()
 
     Public Sub New()
-        ' A process logs to one listener, the first tracing instance's. The tab logs as the add-in and its
-        ' save runs the scheduler's plan in this process: the scheduler's log is made first so that it
-        ' keeps its own file (SchedulerTests read it), whichever class runs first.
-        TFS_DOORS_addin.TracingHelper.GetInstance(TFS_DOORS_addin.TFS_Doors_Application.SchedulerService)
         Sample.Reset()
         File.Delete(_schedulePath)
         File.Delete(Path.Combine(New DirectoryInfo(_schedulePath).Parent.FullName, "ScheduleledTasks.txt"))

@@ -62,9 +62,11 @@ Public Class SchedulerTests
         Assert.Equal(Today, CDate(field("Last Run On")).Date)
 
         Dim noLinks As String = New Global.System.Resources.ResourceManager("TFS_DOORS_SchedulerExecution.Resources", GetType(Scheduling.ExecutionPlan).Assembly).GetString("NOLINKSTOSYNCH")
-        Using log As New StreamReader(New FileStream(Path.Combine(Sample.WorkDir, "logs", "TraceListener_SchedulerService.log"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Assert.Contains(noLinks, log.ReadToEnd())
-        End Using
+        ' A process logs to the listener of its first tracing instance, whichever part made it.
+        Trace.Flush()
+        Dim logs As String = String.Concat(Directory.GetFiles(Path.Combine(Sample.WorkDir, "logs"), "*.log").Select(
+            Function(file) New StreamReader(New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)).ReadToEnd()))
+        Assert.Contains(noLinks, logs)
     End Sub
 
 #End Region

@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Builds the solution and runs the tests under Mono on a fresh sample installation; prints the runner's summary.
+# Builds the solution and runs the tests (extra arguments go to the xunit runner, e.g. -class Tests.CoreTests) under Mono on a fresh sample installation; prints the runner's summary.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 dotnet build TFSDOORS.slnx -nologo -v q
@@ -8,7 +8,7 @@ eval "$(bash stubs/install-sample.sh "$work")"
 export SAMPLE_WORKDIR="$work"
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 set +e
-mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -noshadow -xml "$work/results.xml"
+mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -noshadow -xml "$work/results.xml" "$@"
 rc=$?
 set -e
 passed=$(grep -o 'result="Pass"' "$work/results.xml" | wc -l || true)
