@@ -182,7 +182,9 @@ Public Class WITTabControl
     Private Sub Attributes_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim selectedNode As TreeNode = _linkTree.SelectedNode
         If selectedNode Is Nothing Then
-        ElseIf selectedNode.Parent Is Nothing Then
+            Return
+        End If
+        If selectedNode.Parent Is Nothing Then
             RunJob(Sub() DisplayLinkAttributes(selectedNode))
         Else
             RunJob(Sub() DisplayAttribute(CType(selectedNode.Tag, XmlElement)))

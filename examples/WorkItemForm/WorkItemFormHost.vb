@@ -1,6 +1,9 @@
+Imports System.Runtime.Remoting.Messaging
+Imports System.Runtime.Remoting.Proxies
 Imports Microsoft.TeamFoundation.Client
 Imports Microsoft.TeamFoundation.WorkItemTracking.Client
 Imports Microsoft.TeamFoundation.WorkItemTracking.Controls
+Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking
 
 ''' <summary>
 ''' Does the part of the TFS work item form for one custom control: opens a work item, creates the
@@ -29,7 +32,13 @@ Public Module WorkItemFormHost
         ' The form's sequence: create, site, bind, load.
         Dim control As Control = CType(Activator.CreateInstance(controlType), Control)
         Dim workItemControl As IWorkItemControl = CType(control, IWorkItemControl)
-        workItemControl.SetSite(New System.ComponentModel.Design.ServiceContainer())
+        ' Visual Studio's services as the controls reach them: the DTE serves the document service, in
+        ' which the query results the work item was opened from are open.
+        Dim documentService As New DocumentService()
+        documentService.AddDocument(New QueryResultsDocument(store.TeamProjectCollection, workItem.Project.Name, "All Work Items", "SELECT [System.Id] FROM WorkItems"))
+        Dim services As New System.ComponentModel.Design.ServiceContainer()
+        services.AddService(GetType(EnvDTE.DTE), New Dte(documentService).GetTransparentProxy())
+        workItemControl.SetSite(services)
         workItemControl.WorkItemDatasource = workItem
         workItemControl.InvalidateDatasource()
 
@@ -45,6 +54,27 @@ Public Module WorkItemFormHost
         form.Controls.Add(toolBar)
         Application.Run(form)
     End Sub
+#End Region
+
+#Region "Visual Studio"
+    ''' <summary>
+    ''' Visual Studio's automation object as far as the controls use it: GetObject of the document service.
+    ''' </summary>
+    Private Class Dte
+        Inherits RealProxy
+
+        Private ReadOnly _documentService As DocumentService
+
+        Public Sub New(ByVal documentService As DocumentService)
+            MyBase.New(GetType(EnvDTE.DTE))
+            _documentService = documentService
+        End Sub
+
+        Public Overrides Function Invoke(ByVal message As IMessage) As IMessage
+            Dim methodCall As IMethodCallMessage = CType(message, IMethodCallMessage)
+            Return New ReturnMessage(If(methodCall.MethodName = "GetObject", _documentService, Nothing), Nothing, 0, methodCall.LogicalCallContext, methodCall)
+        End Function
+    End Class
 #End Region
 
 End Module
