@@ -1,6 +1,5 @@
 Imports EnvDTE
 Imports EnvDTE80
-Imports Extensibility
 Imports Microsoft.TeamFoundation.Client
 Imports Microsoft.VisualStudio.CommandBars
 Imports Microsoft.VisualStudio.TeamFoundation
