@@ -1,14 +1,13 @@
 Imports System.ComponentModel.Design
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.Remoting.Messaging
-Imports System.Runtime.Remoting.Proxies
 Imports System.Xml.Linq
 Imports Xunit
 Imports Microsoft.TeamFoundation.Client
 Imports Microsoft.TeamFoundation.WorkItemTracking.Client
 Imports Microsoft.VisualStudio.TeamFoundation.WorkItemTracking
 Imports TFS_DOORS_WitTabControl
+Imports WorkItemForm.WorkItemFormHost
 
 ''' <summary>
 ''' Part 006, the DOORS tab of the work item form: each job through the tab's buttons and drop, as the
@@ -226,23 +225,6 @@ Public Class WitTabTests
         change(database.Descendants("Object").First())
         database.Save(databasePath)
     End Sub
-
-    ''' <summary>Visual Studio's automation object as far as the tab uses it: GetObject of the document service.</summary>
-    Private Class Dte
-        Inherits RealProxy
-
-        Private ReadOnly _documentService As DocumentService
-
-        Public Sub New(ByVal documentService As DocumentService)
-            MyBase.New(GetType(EnvDTE.DTE))
-            _documentService = documentService
-        End Sub
-
-        Public Overrides Function Invoke(ByVal message As IMessage) As IMessage
-            Dim methodCall As IMethodCallMessage = CType(message, IMethodCallMessage)
-            Return New ReturnMessage(If(methodCall.MethodName = "GetObject", _documentService, Nothing), Nothing, 0, methodCall.LogicalCallContext, methodCall)
-        End Function
-    End Class
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _answering.Stop()

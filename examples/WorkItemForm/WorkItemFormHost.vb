@@ -60,7 +60,7 @@ Public Module WorkItemFormHost
     ''' <summary>
     ''' Visual Studio's automation object as far as the controls use it: GetObject of the document service.
     ''' </summary>
-    Private Class Dte
+    Public Class Dte
         Inherits RealProxy
 
         Private ReadOnly _documentService As DocumentService
