@@ -108,6 +108,25 @@ Public Class AddinTests
     End Sub
 
     <Fact>
+    Public Sub SingleTaskTakesItsTextFromTheWritableSelectedObjectOnly()
+        Dim databasePath As String = Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")
+        Dim database As XDocument = XDocument.Load(databasePath)
+        For Each doorsObject As XElement In database.Descendants("Object")
+            doorsObject.SetAttributeValue("Selected", {"3", "4"}.Contains(doorsObject.Attribute("Number").Value))
+        Next
+        database.Save(databasePath)
+        Open(1)
+        Tab(1)
+        Check("CreateTaskTab_SelectedObjects")
+        Click("DOORSTFS_Start", "Yes", "OK")
+
+        Dim task As WorkItem = NewTasks().Single()
+        Assert.Equal("Password reset", task.Title)
+        Assert.Equal("ID : 3:/DoorsDemo/Requirements" + vbCrLf + "The user can ask for a new password by e-mail.", task.Description)
+        Assert.Equal({ObjectUrl + "3"}, Hyperlinks(task))
+    End Sub
+
+    <Fact>
     Public Sub StartOnLinkingTabLinksBothWaysOnceAndDoorsRecordsEachLink()
         Open(1, 3)
         Tab(2)

@@ -157,8 +157,8 @@ Public Class ProxyCreation
         End If
         ProxyWorkItem.AreaPath = areaPath & doorsProxyPath
 
-        ' Initial values are set before the first save. Each SetChangedFieldValue call catches its
-        ' own errors, so one missing field does not stop the rest.
+        ' Initial values are set here; the proxy is saved later, after SetData. Each
+        ' SetChangedFieldValue call catches its own errors, so one missing field does not stop the rest.
         Try
             SetChangedFieldValue("Blocked", "YES", errorMessage)
             SetChangedFieldValue("WID", Convert.ToString(workItem.Id), errorMessage)

@@ -1116,6 +1116,8 @@ Partial Public Class AddinManager
                 TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.RELOADDOORSOBJECTDATA)
                 '1) Populating Module object and  Object Heading and Object text properties of Module Object.
                 For Each rowElement In root
+                    ' Only the row counted above (not deleted, writable) gives the task its data.
+                    If Convert.ToBoolean(rowElement.Attributes("IsDeleted").Value) Or Not Convert.ToBoolean(rowElement.Attributes("CanWrite").Value) Then Continue For
                     For Each dataElement In rowElement.ChildNodes
                         elementAttributes = dataElement.Attributes()
                         propName = elementAttributes("Name").Value
