@@ -52,6 +52,12 @@ Public Module WorkItemFormHost
         control.Dock = DockStyle.Fill
         form.Controls.Add(control)
         form.Controls.Add(toolBar)
+        ' The DOORS client's module window below it, to drag DOORS objects from.
+        Dim doorsWindow As New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual}
+        AddHandler form.Shown, Sub()
+                                   doorsWindow.Location = New Point(form.Left, form.Bottom)
+                                   doorsWindow.Show()
+                               End Sub
         Application.Run(form)
     End Sub
 #End Region
