@@ -1762,7 +1762,7 @@ Partial Public Class AddinManager
                         ' A link that already exists is reported to the user and not created
                         ' again, and False is returned.
                         If IsDuplicateDoorsLink(tempWorkItem, url) Then
-                            MessageBox.Show(_resourceManager.GetString("CREATENEWLINKSINFORMATION4") + tempWorkItem.Id.ToString + vbCrLf + _resourceManager.GetString("CREATENEWLINKSINFORMATION1") + vbCrLf + url, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            MessageBox.Show(_resourceManager.GetString("CREATENEWLINKSINFORMATION4") + tempWorkItem.Id.ToString + vbCrLf + String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION1"), 1) + vbCrLf + url, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Return validLink
                         Else
                             If CreateWorkItemLink(tempWorkItem, doc, False, errorMessage) Then
