@@ -36,7 +36,8 @@ Namespace DoorsTypeLibrary
         ''' The object under the mouse at screen point (x, y), or Nothing.
         ''' </summary>
         Private Function ObjectAt(ByVal x As Integer, ByVal y As Integer) As ListViewItem
-            Return _objectList.GetItemAt(_objectList.PointToClient(New Point(x, y)).X, _objectList.PointToClient(New Point(x, y)).Y)
+            Dim clientPoint As Point = _objectList.PointToClient(New Point(x, y))
+            Return _objectList.GetItemAt(clientPoint.X, clientPoint.Y)
         End Function
 
         Private Sub ObjectList_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles _objectList.DragOver
@@ -62,9 +63,9 @@ Namespace DoorsTypeLibrary
             For Each item As ListViewItem In _objectList.SelectedItems
                 urls.Add(CStr(item.Tag))
             Next
-            Dim data As New DataObject()
-            data.SetData(DataFormats.OemText, String.Join("::::", urls))
-            data.SetData(DataFormats.Text, String.Join("::::", urls))
+            Dim urlText As String = String.Join("::::", urls)
+            Dim data As New DataObject(DataFormats.OemText, urlText)
+            data.SetData(DataFormats.Text, urlText)
             _objectList.DoDragDrop(data, DragDropEffects.Copy)
         End Sub
 
