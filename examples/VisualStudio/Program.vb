@@ -22,9 +22,10 @@ Public Module Program
         host.ExecuteCommand(addin, CommandName)
         Dim window As Form = Application.OpenForms("DOORSTFS_MenuForm")
         If window IsNot Nothing Then
-            ' The DOORS client's module window beside it, to drag work items onto.
-            Dim doorsWindow As New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual, .Location = New Point(window.Right + 40, window.Top)}
-            doorsWindow.Show()
+            ' The DOORS client's module window beside it, to drag work items onto, when DOORS is there.
+            If System.IO.File.Exists(Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")) Then
+                Call New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual, .Location = New Point(window.Right + 40, window.Top)}.Show()
+            End If
             Application.Run(New ApplicationContext(window))
         End If
         addin.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)

@@ -52,12 +52,14 @@ Public Module WorkItemFormHost
         control.Dock = DockStyle.Fill
         form.Controls.Add(control)
         form.Controls.Add(toolBar)
-        ' The DOORS client's module window below it, to drag DOORS objects from.
-        Dim doorsWindow As New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual}
-        AddHandler form.Shown, Sub()
-                                   doorsWindow.Location = New Point(form.Left, form.Bottom)
-                                   doorsWindow.Show()
-                               End Sub
+        ' The DOORS client's module window below it, to drag DOORS objects from, when DOORS is there.
+        If System.IO.File.Exists(Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")) Then
+            Dim doorsWindow As New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual}
+            AddHandler form.Shown, Sub()
+                                       doorsWindow.Location = New Point(form.Left, form.Bottom)
+                                       doorsWindow.Show()
+                                   End Sub
+        End If
         Application.Run(form)
     End Sub
 #End Region
