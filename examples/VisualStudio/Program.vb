@@ -24,7 +24,8 @@ Public Module Program
         If window IsNot Nothing Then
             ' The DOORS client's module window beside it, to drag work items onto, when DOORS is there.
             If System.IO.File.Exists(Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")) Then
-                Call New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual, .Location = New Point(window.Right + 40, window.Top)}.Show()
+                Dim doorsWindow As New DoorsTypeLibrary.DoorsModuleWindow With {.StartPosition = FormStartPosition.Manual, .Location = New Point(window.Right + 40, window.Top)}
+                doorsWindow.Show()
             End If
             Application.Run(New ApplicationContext(window))
         End If
