@@ -261,6 +261,7 @@ Public Class AddinTests
         Find("TFSPassword").Text = "Passw0rd"
         For Each test As String() In {
             New String() {"http://localhost/tfs", "DEMO\tfsuser", "INVALIDTFSURL"},
+            New String() {"http://127.0.0.1:8080/tfs/DefaultCollection", "DEMO\tfsuser", "TFSCONNECTIONMESSAGE"},
             New String() {VisualStudio.CollectionUrl, "tfsuser", "INVALIDUSERDOMAIN"},
             New String() {"http://otherhost:8080/tfs/DefaultCollection", "DEMO\tfsuser", "TFSERROR2"},
             New String() {"http://localhost:8080/tfs/OtherCollection", "DEMO\tfsuser", "TFSERROR2"},

@@ -186,7 +186,7 @@ Partial Public Class DOORSTFS_MenuForm
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function IsValidTFSUrlFormat(ByVal tfsUrl As String) As Boolean
-        Dim regEx As String = "^(http|https)://[A-Za-z0-9 -]+:[0-9]+/[A-Za-z0-9 -]+/[A-Za-z0-9-_][A-Za-z0-9- _]*[A-Za-z0-9-_]"
+        Dim regEx As String = "^(http|https)://[A-Za-z0-9 .-]+:[0-9]+/[A-Za-z0-9 -]+/[A-Za-z0-9-_][A-Za-z0-9- _]*[A-Za-z0-9-_]"
         Dim match As Match = System.Text.RegularExpressions.Regex.Match(tfsUrl, regEx)
         If match.Success Then
 
@@ -270,8 +270,8 @@ Partial Public Class DOORSTFS_MenuForm
     Private Sub SaveConfigurationFile()
         ' This writes the captured DOORS and TFS values into the first schedulerconfiguration
         ' element of the file named in the registry, creating the element when none exists.
-        ' Passwords are written only through crypt.Encrypt. Nothing is written when the registry
-        ' path is missing or the file does not exist.
+        ' Passwords are written only through crypt.Encrypt. When the registry path is missing or
+        ' the file does not exist, nothing is written and the save fails.
         Dim crypt As Cryptography = New Cryptography
         Try
             Dim path As String = Nothing
@@ -347,6 +347,8 @@ Partial Public Class DOORSTFS_MenuForm
                 schedulerXmlDoc.Save(path)
                 schedulerXmlDoc.RemoveAll()
                 schedulerXmlDoc = Nothing
+            Else
+                Throw New FileNotFoundException(path)
             End If
         Catch ex As Exception
             TracingHelper.GetInstance.WriteError(MethodBase.GetCurrentMethod, My.Resources.UNABLETOSAVECONFIGDATA)
