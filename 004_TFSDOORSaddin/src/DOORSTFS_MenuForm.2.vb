@@ -112,7 +112,7 @@ Partial Public Class DOORSTFS_MenuForm
                 TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.DOORSTFSMENUINITIALIZATION & " " & tmpException.Message.ToString)
             End If
             Throw New AddinException(TFS_Doors_ErrorCode.DefaultSystemException, _
-                                     _addinManager.GetString("MENUFORMINITIALIZATIONERROR"))
+                                     addinManager.GetString("MENUFORMINITIALIZATIONERROR"))
         End Try
 
         ' Selection, direction and item number all start at 1, which is the first option.
@@ -145,14 +145,13 @@ Partial Public Class DOORSTFS_MenuForm
     ''' </summary>
     Private Function GetSelectedItemNumber(ByVal optionsGroupBox As Windows.Forms.GroupBox) As Int32
 
-        Dim myRadioButton As Windows.Forms.RadioButton = Nothing
+        Dim myRadioButton As Windows.Forms.Control = Nothing
         Dim selectedItem As Int32 = 0
 
         Try
-            ' The loop variable is typed RadioButton. A control of another type fails the cast and
-            ' ends in the Catch, so 0 is returned.
+            ' Controls that are not radio buttons are skipped.
             For Each myRadioButton In optionsGroupBox.Controls
-                If TypeOf myRadioButton Is RadioButton AndAlso myRadioButton.Checked Then
+                If TypeOf myRadioButton Is RadioButton AndAlso CType(myRadioButton, RadioButton).Checked Then
                     ' Tag must hold a value CInt can convert, for example "2" gives 2. Anything
                     ' else throws and 0 is returned.
                     selectedItem = CInt(myRadioButton.Tag)

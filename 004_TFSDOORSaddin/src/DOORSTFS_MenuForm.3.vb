@@ -215,14 +215,14 @@ Partial Public Class DOORSTFS_MenuForm
 
                     _isDocumentClosed = True
                     Close()
+                    Exit Sub
 
                 End If
 
             Catch ex As Exception
 
-                ' A closed document shows up as a null reference, and it is recognised by the
-                ' exception message text.
-                If (ex.Message.Contains("Object reference not set to an instance of an object.")) Then
+                ' A closed document shows up as a null reference.
+                If (TypeOf ex Is NullReferenceException) Then
 
 
                     _isDocumentClosed = True
@@ -370,12 +370,13 @@ Partial Public Class DOORSTFS_MenuForm
 
                 _isDocumentClosed = True
                 Close()
+                Exit Sub
 
             End If
 
         Catch ex As Exception
 
-            If (ex.Message.Contains("Object reference not set to an instance of an object.")) Then
+            If (TypeOf ex Is NullReferenceException) Then
 
 
                 _isDocumentClosed = True
@@ -559,12 +560,13 @@ Partial Public Class DOORSTFS_MenuForm
 
                 _isDocumentClosed = True
                 Close()
+                Exit Sub
 
             End If
 
         Catch ex As Exception
 
-            If (ex.Message.Contains("Object reference not set to an instance of an object.")) Then
+            If (TypeOf ex Is NullReferenceException) Then
 
 
                 _isDocumentClosed = True

@@ -354,16 +354,17 @@ Partial Public Class DOORSTFS_MenuForm
             resultDocument = CType(_activeDocument, IResultsDocument)
 
             Try
-                ' A null query name means the query document was closed. The form closes, but this
-                ' method still runs on past this check.
+                ' A null query name means the query document was closed. The form closes and
+                ' loading stops.
                 If resultDocument.QueryDocument.Name Is Nothing Then
                     _isDocumentClosed = True
                     Me.Close()
+                    Exit Sub
                 End If
             Catch ex As Exception
-                ' Only an exception whose message contains this English text is taken as a closed
-                ' document. Any other exception is ignored and loading continues.
-                If ex.Message.Contains("Object reference not set to an instance of an object.") Then
+                ' A null reference is taken as a closed document. Any other exception is ignored
+                ' and loading continues.
+                If TypeOf ex Is NullReferenceException Then
                     _isDocumentClosed = True
                     Me.Close()
                     TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.Resources.WITDOCNOTOPEN1)
@@ -594,7 +595,7 @@ Partial Public Class DOORSTFS_MenuForm
 
                             Else
                                 'Work Item Link processing failed failed so log failed attempt
-                                failedDOORSId = failedDOORSId + workItem.Id.ToString() + ": " + workItem.Title
+                                failedDOORSId = failedDOORSId + workItem.Id.ToString() + ": " + workItem.Title + vbCrLf
 
                                 ' A lost connection stops the whole loop. Items already linked in
                                 ' this pass are not reported, because the summary box is never

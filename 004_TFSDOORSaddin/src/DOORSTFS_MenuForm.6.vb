@@ -47,7 +47,7 @@ Partial Public Class DOORSTFS_MenuForm
             Case Else
                 ' Any other code beginning with "TF" gets the generic server text followed by the
                 ' full original message.
-                Dim code As String = tfsErrorCode.Substring(0, 2)
+                Dim code As String = Strings.Left(tfsErrorCode, 2)
                 If (code.Equals("TF")) Then
                     _errorMessage = _addinManager.GetString("TFSERROR") + vbCrLf + exceptionMessage
                 Else
@@ -103,10 +103,9 @@ Partial Public Class DOORSTFS_MenuForm
         Try
 
             Dim SizeTmp As Integer = 0
-            ' Maximum / Step is a Double division, and Integer.TryParse accepts only whole-number
-            ' text. For example, 10 / 2 gives "5", so size is 5, but 10 / 4 gives "2.5", so size
-            ' falls back to 0.
-            If Integer.TryParse(Convert.ToString(DOORSTFS_ProgressBar.Maximum / DOORSTFS_ProgressBar.Step), SizeTmp) = True Then
+            ' Maximum / Step is a Double division, rounded up to whole steps. For example, 10 / 2
+            ' gives 5 and 10 / 4 gives 3.
+            If Integer.TryParse(Convert.ToString(Math.Ceiling(DOORSTFS_ProgressBar.Maximum / DOORSTFS_ProgressBar.Step)), SizeTmp) = True Then
                 size = SizeTmp
             Else
                 size = 0
@@ -115,9 +114,8 @@ Partial Public Class DOORSTFS_MenuForm
             DOORSTFS_ProgressBar.PerformStep()
 
             ' PerformStep stops at Maximum, so the final value can divide unevenly. With Maximum
-            ' 10 and Step 3, the fourth step leaves Value at 10, 10 / 3 does not parse, and curr
-            ' shows 0.
-            If Integer.TryParse(Convert.ToString(DOORSTFS_ProgressBar.Value / DOORSTFS_ProgressBar.Step), SizeTmp) = True Then
+            ' 10 and Step 3, the fourth step leaves Value at 10, and 10 / 3 rounds up to 4.
+            If Integer.TryParse(Convert.ToString(Math.Ceiling(DOORSTFS_ProgressBar.Value / DOORSTFS_ProgressBar.Step)), SizeTmp) = True Then
                 curr = SizeTmp
             Else
                 curr = 0
@@ -185,9 +183,11 @@ Partial Public Class DOORSTFS_MenuForm
                 Dim resultsDocument As IResultsDocument = CType(witTrackingDoc, IResultsDocument)
                 TFSTab_ActiveDocumentName.Text = resultsDocument.QueryDocument.Name
 
-                ' With nothing selected, the counts and the Start and Cancel states keep their
-                ' previous values. Only the query name and the list are refreshed.
+                ' With nothing selected, the counts show no selection and Start is disabled.
                 If ((resultsDocument.SelectedItemIds Is Nothing) OrElse (resultsDocument.SelectedItemIds.Length.Equals(0))) Then
+                    TFSTab_TotalWorkItems.Text = Convert.ToString(resultsDocument.WorkItems.Count)
+                    TFSTab_SelectedWorkitems.Text = "0"
+                    DOORSTFS_Start.Enabled = False
                     RefrashDragDropPage()
                     Exit Sub
                 End If
