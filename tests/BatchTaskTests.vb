@@ -71,9 +71,37 @@ Public Class BatchTaskTests
         Assert.Equal(0, store.Query("SELECT [Title] FROM WorkItems WHERE [Title] = '/DoorsDemo/Requirements: 3'").Count)
     End Sub
 
+    ''' <summary>
+    ''' A work item type with a required field the run leaves empty refuses the save of the DoorsProxy
+    ''' (in the link) or of the Task (in the run): DOORS is told the run failed, records no link, and the
+    ''' run is no longer in progress.
+    ''' </summary>
+    <Theory>
+    <InlineData("DoorsProxy")>
+    <InlineData("Task")>
+    Public Sub CreateBatchTasksReportsARefusedSave(ByVal typeName As String)
+        Dim collectionPath As String = IO.Path.Combine(Sample.WorkDir, "tfs", "DefaultCollection.xml")
+        Dim collection As XElement = XElement.Load(collectionPath)
+        collection.Descendants("WorkItemType").Single(Function(t) t.@name = typeName).Add(<Field name="Priority" required="true"/>)
+        collection.Save(collectionPath)
+        ConnectToProject("DoorsDemo")
+        _doors.runStr("tfsApi_getSelection(3)")
+        _batchTasks.CreateBatchTasks()
+
+        Assert.Equal(_messages.GetString("BATCHTASKFAILED"), BatchTaskResult())
+        Assert.False(_batchTasks.ProgressStatus)
+        Assert.Single(XElement.Load(Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")).Descendants("TfsLink"))
+    End Sub
+
 #End Region
 
 #Region "Connection errors"
+
+    <Fact>
+    Public Sub ConnectToTFSTakesAHostWithDots()
+        Assert.Equal(1, _batchTasks.ConnectToTFS("http://127.0.0.1:8080/tfs/DefaultCollection::::DEMO::::tfsuser::::Passw0rd"))
+        Assert.Equal(_messages.GetString("TFSCONNECTIONSUCCESS"), _doors.result)
+    End Sub
 
     ''' <summary>
     ''' A collection the server does not have and a wrong password answer the code's messages and -1.
@@ -113,11 +141,18 @@ Public Class BatchTaskTests
     ''' once the run is in progress and returns the message of the tfs_BatchTaskResult call.
     ''' </summary>
     Private Function RunBatch(ByVal action As Action) As String
-        Dim databasePath As String = Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")
         _doors.runStr("tfsApi_getSelection(3)")
         _batchTasks.CreateBatchTasks()
         Assert.True(SpinWait.SpinUntil(Function() _batchTasks.ProgressStatus, 10000))
         If action IsNot Nothing Then action()
+        Return BatchTaskResult()
+    End Function
+
+    ''' <summary>
+    ''' The message of the tfs_BatchTaskResult call, once DOORS has it (Nothing after ten seconds).
+    ''' </summary>
+    Private Function BatchTaskResult() As String
+        Dim databasePath As String = Environment.GetEnvironmentVariable("DOORS_STANDIN_DATABASE")
         For attempt As Integer = 1 To 100
             Thread.Sleep(100)
             Try

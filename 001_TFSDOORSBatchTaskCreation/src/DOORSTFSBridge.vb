@@ -277,8 +277,9 @@ Public Class DOORSTFSBridge
                                                       My.Resources.SETTINGDOORSRESULT + result)
                 _doorsTypeLibrary.result = result
             Catch ex As Exception
-                ' A failure while setting the result is logged but not reported through
-                ' errorMessage. AddinException instances are not logged here.
+                ' A failure while setting the result is reported as a lost DOORS connection.
+                ' AddinException instances are not logged here.
+                errorMessage = "Could Not Connect To DOORS"
                 If (TypeOf ex Is AddinException) = False Then
                     _addinManager.WriteErrorLogMessage(MethodInfo.GetCurrentMethod(), ex.Message)
                 End If

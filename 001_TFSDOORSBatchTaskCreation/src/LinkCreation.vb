@@ -140,8 +140,8 @@ Public Class LinkCreation
             Return False
         End If
 
-        ' Any exception from the link constructor through Save is logged with the incoming
-        ' errorMessage and not rethrown. The last value of linkStatus is then returned.
+        ' Any exception from the link constructor through Save is logged with its message, which
+        ' is passed back in errorMessage, and not rethrown. False is then returned.
         Try
 
             link = New Hyperlink(linkUrl)
@@ -170,6 +170,8 @@ Public Class LinkCreation
             End If
         Catch ex As Exception
             '(3.1.4.3) 
+            linkStatus = False
+            errorMessage = ex.Message
             _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
         End Try
 

@@ -106,7 +106,7 @@ Public Class TFSDOORS_ComClass
     Public Function ConnectToTFS(ByVal tfsInformation As String) As Integer
         Dim result As String = String.Empty
         Dim tfsCollection As Collection = Nothing
-        Dim strPattern As String = "^(http|https)://[A-Za-z0-9 -]+:[0-9]+/[A-Za-z0-9 -]+/[A-Za-z0-9-_][A-Za-z0-9- _]*[A-Za-z0-9-_]"
+        Dim strPattern As String = "^(http|https)://[A-Za-z0-9 .-]+:[0-9]+/[A-Za-z0-9 -]+/[A-Za-z0-9-_][A-Za-z0-9- _]*[A-Za-z0-9-_]"
         Dim tfsMatch As System.Text.RegularExpressions.Match = Nothing
 
         If result.Equals("Could Not Connect To DOORS") Then
@@ -291,24 +291,28 @@ Public Class TFSDOORS_ComClass
                 ' the DOORS side skips them.
                 If doorsResult.Equals("Could Not Connect To DOORS") Then
                     _doors.SetResult("ERROR:" & _generateTasksUIResourceManager.GetString("TFSCONNECTIONERROR1"), doorsResult)
+                    Me.ProgressStatus = False
                     Exit Sub
                 End If
 
                 If doorsResult.Equals("ERROR:Configuration Module is not available.") Then
                     _doors.SetResult("ERROR:" & _generateTasksUIResourceManager.GetString("NOCONFIGMODULE"), doorsResult)
                     _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), doorsResult)
+                    Me.ProgressStatus = False
                     Exit Sub
                 End If
 
                 If doorsResult.Equals("ERROR:Null Module") Then
                     _doors.SetResult("ERROR:" & _generateTasksUIResourceManager.GetString("NULLMODULE"), doorsResult)
                     _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), doorsResult)
+                    Me.ProgressStatus = False
                     Exit Sub
                 End If
 
                 If doorsResult.Equals("ERROR:Selected module is TFS DOORS CONFIGURATION Module") Then
                     _doors.SetResult("ERROR:" & _generateTasksUIResourceManager.GetString("CONFIGERROR"), doorsResult)
                     _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), doorsResult)
+                    Me.ProgressStatus = False
                     Exit Sub
                 End If
             End If
@@ -322,6 +326,7 @@ Public Class TFSDOORS_ComClass
                 'Iterate through the Doors WorkItems and create Tasks in TFS based on the User specifed checkbox value
                 For Each doorsWorkItem In doorsRoot
                     If _isStop Then
+                        Me.ProgressStatus = False
                         _doors.SetBatchTaskOperationResult(_generateTasksUIResourceManager.GetString("BATCHTASKFAILED"))
                         Exit Sub
                     End If
@@ -363,6 +368,7 @@ Public Class TFSDOORS_ComClass
                     End If
                 Next
             Else
+                Me.ProgressStatus = False
                 Return
             End If
 
@@ -384,6 +390,8 @@ Public Class TFSDOORS_ComClass
 
         Catch ex As Exception
             If Not TypeOf ex Is AddinException Then _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), ex.Message)
+            Me.ProgressStatus = False
+            _doors.SetBatchTaskOperationResult(_generateTasksUIResourceManager.GetString("BATCHTASKFAILED"))
         End Try
         ' Skipped by every Exit Sub inside the Try, because there is no Finally.
         _isStop = True
