@@ -136,6 +136,7 @@ Public Class MigrationWizard
 
         ' Cleared first so pressing Next again after Back does not list the collections twice.
         TeamProjectCollectionList.Items.Clear()
+        TotalWorkItemCount = 0
         If (TFSHttpProtocol.Checked = True) Then
             Protocol = "http"
         End If
