@@ -69,6 +69,21 @@ Public Class SchedulerTests
         Assert.Contains(noLinks, logs)
     End Sub
 
+    ''' <summary>
+    ''' A schedule file that cannot be loaded leaves today's plan as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub UnreadableScheduleKeepsThePlan()
+        Sample.Reset()
+        Dim schedulePath As String = Scheduling.ExecutionPlan.ReadSchedulerInfoFilePath()
+        File.WriteAllText(schedulePath, "<DRSTFSDataSet xmlns=""http://tempuri.org/XMLSchema1.xsd"">" + Entry(1, Today, False, 0, 0, 1, 0, 0, 1, Date.MinValue, 0) + "</DRSTFSDataSet>")
+        Scheduling.Scheduler.RunExecutionPlan()
+        File.WriteAllText(schedulePath, File.ReadAllText(schedulePath).Replace("</DRSTFSDataSet>", ""))
+
+        Scheduling.Scheduler.RunExecutionPlan()
+        Assert.Equal({1}, PlannedTaskIds())
+    End Sub
+
 #End Region
 
 #Region "Recurrence rules"
@@ -105,6 +120,10 @@ Public Class SchedulerTests
         Assert.False(weekly.IsTodaysTask(Monday.AddDays(1)))
         Assert.False(weekly.IsTodaysTask(Monday.AddDays(7)))
         Assert.True(weekly.IsTodaysTask(Monday.AddDays(14)))
+        ' Mondays every third week from 23 December 2024, counted across the year end.
+        Dim acrossYears As New Scheduling.WeeklyRecurrence(New Date(2024, 12, 23), 0, 0, Nothing, 32, 3)
+        Assert.True(acrossYears.IsTodaysTask(New Date(2025, 1, 13)))
+        Assert.False(acrossYears.IsTodaysTask(New Date(2025, 1, 20)))
     End Sub
 
     ''' <summary>

@@ -234,7 +234,7 @@ Public Class Execution
             Return True
         End If
 
-        _semaphore -= 1
+        Interlocked.Decrement(_semaphore)
         Return False
     End Function
 
@@ -340,7 +340,7 @@ Public Class Execution
             _currentlyWorkingTask.Remove(workingTask)
 
             ' Increment sephamore to execute more tasks
-            _semaphore += 1
+            Interlocked.Increment(_semaphore)
         End If
     End Sub
 

@@ -52,9 +52,9 @@ Public Class ExecutionPlan
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(xmlFilePath)
         Catch ex As Exception
-            ' Execution carries on after a load failure. The document stays empty, so no task
-            ' is found and an empty plan still reaches the save step.
+            ' A file that cannot be loaded leaves the saved plan and its date as they are.
             _addinManager.WriteErrorLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.UNABLETOLOADXML)
+            Return
         End Try
         ' Each SchedulerInfo element is one task, and its fields are read by child position.
         ' The order of child elements in the file must not change.

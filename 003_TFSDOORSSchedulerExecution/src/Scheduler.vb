@@ -46,7 +46,7 @@ Public Module Scheduler
     End Function
 
     ''' <summary>
-    ''' The task file lives in the parent of the folder returned by
+    ''' The task file lives in the folder of the file returned by
     ''' ExecutionPlan.ReadSchedulerInfoFilePath.
     ''' </summary>
     Private Function GetScheduleledTaskFileName() As String

@@ -7,6 +7,7 @@ Public Class Timer
 #Region "Private members"
     Private _timer As System.Timers.Timer
     Private _interval As Integer = 0
+    Private _stopped As Boolean = False
     Private _addinManager As New AddinManager()
     ''' <summary>
     ''' Shared across instances. It is written here and by Scheduler.GetExecutableTasks before tasks
@@ -24,6 +25,7 @@ Public Class Timer
     Public Sub StartTimer(interval As Integer)
         _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.TFS_DOORS, MethodBase.GetCurrentMethod(), My.Resources.TIMERSTART)
         _interval = interval
+        _stopped = False
         _timer = New System.Timers.Timer(interval)
         Try
             'run the execution plan
@@ -38,6 +40,7 @@ Public Class Timer
 
     Public Sub StopTimer()
         ' Valid only after StartTimer, since _timer is Nothing until then.
+        _stopped = True
         _timer.Enabled = False
     End Sub
 
@@ -70,7 +73,8 @@ Public Class Timer
             _addinManager.WriteErrorLogMessage(TFS_Doors_Application.TFS_DOORS, MethodBase.GetCurrentMethod(), My.Resources.RUNNINGEXECTASKERROR)
         End Try
 
-        _timer.Start()
+        ' A stop requested while this tick ran is not undone.
+        If Not _stopped Then _timer.Start()
 
     End Sub
 

@@ -100,8 +100,8 @@ Public Class WeeklyRecurrence
             Return False
         End If
 
-        'Get the week number diffrence bewtween the current dates and the start date
-        weekNumber = GetWeekNumber(referenceDate.Date) - GetWeekNumber(_startTime.Date)
+        'Get the number of weeks (starting on Monday) between the start date's week and the current date's week
+        weekNumber = DateDiff(DateInterval.WeekOfYear, _startTime.Date, referenceDate.Date, FirstDayOfWeek.Monday)
         If Not (weekNumber Mod _weeksOn = 0) Then
             Return False
         End If
