@@ -130,6 +130,29 @@ Public Class SchedulerControlTests
 
 #End Region
 
+#Region "Display language"
+
+    ''' <summary>
+    ''' A regional format other than the display language leaves the thread's display language as it is.
+    ''' </summary>
+    <Fact>
+    Public Sub DisplayLanguageStaysWithAnotherFormat()
+        Dim thread As Threading.Thread = Threading.Thread.CurrentThread
+        Dim culture As Globalization.CultureInfo = thread.CurrentCulture
+        Dim uiCulture As Globalization.CultureInfo = thread.CurrentUICulture
+        thread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        thread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+        Try
+            Host(1)
+            Assert.Equal("en-US", thread.CurrentUICulture.Name)
+        Finally
+            thread.CurrentCulture = culture
+            thread.CurrentUICulture = uiCulture
+        End Try
+    End Sub
+
+#End Region
+
 #Region "Helpers"
 
     ''' <summary>

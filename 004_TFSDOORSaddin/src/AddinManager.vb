@@ -77,11 +77,6 @@ Partial Public Class AddinManager
         End Set
     End Property
     Public Sub New()
-        ' The UI culture is aligned with the formatting culture so the ResourceManager below looks
-        ' up messages in the same culture used for numbers and dates.
-        If Not System.Threading.Thread.CurrentThread.CurrentUICulture.Equals(System.Threading.Thread.CurrentThread.CurrentCulture) Then
-            System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-        End If
         ' The base name must match the embedded resource name. Otherwise every GetString call
         ' throws MissingManifestResourceException.
         _resourceManager = New ResourceManager("TFS_DOORS_addin.TFS_DOORS_Messages", System.Reflection.Assembly.GetExecutingAssembly())

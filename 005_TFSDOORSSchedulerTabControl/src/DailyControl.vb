@@ -16,11 +16,6 @@ Public Class DailyControl
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        If Not System.Threading.Thread.CurrentThread.CurrentUICulture.Equals(System.Threading.Thread.CurrentThread.CurrentCulture) Then
-            ' GetString without a culture uses CurrentUICulture, so messages follow the regional
-            ' format culture.
-            System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-        End If
         _dailyControlResourceManager = New _
             System.Resources.ResourceManager("TFS_DOORS_SchedulerTabControl.ScheduleTabControlUI" _
             , System.Reflection.Assembly.GetExecutingAssembly())

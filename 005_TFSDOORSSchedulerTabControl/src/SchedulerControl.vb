@@ -150,15 +150,6 @@ Public Class SchedulerControl
         ' Add any initialization after the InitializeComponent() call.
         Try
             ' This will use the resources specific to the current culture
-            Dim culture = System.Threading.Thread.CurrentThread.CurrentCulture
-            Dim uiCulture = System.Threading.Thread.CurrentThread.CurrentUICulture
-            ' The thread's UI culture is forced to match the formatting culture, so resource
-            ' lookups below follow the user's regional setting. This change applies to the whole
-            ' thread, not just this control.
-            If Not uiCulture.Equals(culture) Then
-                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            End If
-
             ' The base name must match the embedded resource name. If a key is missing, GetString
             ' returns Nothing.
             _schedulerTabUIResourceManager = New System.Resources.ResourceManager("TFS_DOORS_SchedulerTabControl.ScheduleTabControlUI", System.Reflection.Assembly.GetExecutingAssembly)
@@ -1319,7 +1310,7 @@ Public Class SchedulerControl
             'InadVertent overlapping of "Every n day" label and textbox in Daily option is avoided
             If (Scheduler_DailyOptions.Scheduler_EveryDay.Width > Scheduler_DailyOptions.Scheduler_NoOfDays.Location.X) Then
                 Scheduler_DailyOptions.Scheduler_NoOfDays.Left = Scheduler_DailyOptions.Scheduler_EveryDay.Width + 5
-                Scheduler_DailyOptions.Scheduler_Day.Left = Scheduler_DailyOptions.Scheduler_NoOfDays.Width + 5
+                Scheduler_DailyOptions.Scheduler_Day.Left = Scheduler_DailyOptions.Scheduler_NoOfDays.Left + Scheduler_DailyOptions.Scheduler_NoOfDays.Width + 5
             End If
 
             startLocX = Scheduler_DailyOptions.Scheduler_Day.Left + Scheduler_DailyOptions.Scheduler_Day.Width

@@ -26,11 +26,6 @@ Public Class WeeklyControl
     ''' </summary>
     Public Sub New()
         InitializeComponent()
-        ' The UI culture is made to match the current culture so the warning text comes from the
-        ' resources for the format culture. This changes the whole thread, not just this control.
-        If Not System.Threading.Thread.CurrentThread.CurrentUICulture.Equals(System.Threading.Thread.CurrentThread.CurrentCulture) Then
-            System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-        End If
         _resourceManager = New System.Resources.ResourceManager("TFS_DOORS_SchedulerTabControl.ScheduleTabControlUI", System.Reflection.Assembly.GetExecutingAssembly)
     End Sub
 
