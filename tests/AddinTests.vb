@@ -271,6 +271,15 @@ Public Class AddinTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ClosingTheResultsStopsAStartBeforeItAsks()
+        Open(1)
+        Tab(1)
+        _host.DocumentService.RemoveDocument(_host.ResultsDocument)
+        Assert.Equal({_messages.GetString("TEAMSERVERNOTCONNECTED")}, Click("DOORSTFS_Start", "Yes", "OK"))
+        Assert.Null(Application.OpenForms("DOORSTFS_MenuForm"))
+    End Sub
+
 #End Region
 
 #Region "Helpers"

@@ -146,6 +146,8 @@ Partial Public Class AddinManager
         Catch ex As Exception
             If Not TypeOf (ex) Is AddinException Then
                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), " " + My.Resources.FETCHINGTEAMPROJECTCOLLECTION + " " + ex.Message.ToString)
+            Else
+                Throw
             End If
             ' A null-reference message is taken to mean the TFS connection was lost. Other
             ' exceptions are logged only, and the method then returns whatever collection was

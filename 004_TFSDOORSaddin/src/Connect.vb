@@ -77,6 +77,7 @@ Public Class Connect
                         _addinCommand = dte.AddNamedCommand2(_addInInstance, My.Resources.TFSDOORSADDIN, _resourceManager.GetString("DOORSTFSTEXT"), _resourceManager.GetString("COMMANDTOOLTIP"), False, My.Resources.Doors_TFS_Icon, Nothing, CInt(vsCommandStatus.vsCommandStatusSupported) + CInt(vsCommandStatus.vsCommandStatusEnabled), vsCommandStyle.vsCommandStylePictAndText, vsCommandControlType.vsCommandControlTypeButton)
                     Catch ex As Exception
                         TracingHelper.GetInstance().WriteVerbrose(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.ONCONNECTIONERROR + ex.Message)
+                        Throw New AddinException(TFS_Doors_ErrorCode.DefaultSystemException, _resourceManager.GetString("ADDINONCONNECTIONERROR"))
                     End Try
                 End If
                 _addinCommand.AddControl(toolsPopup.CommandBar, 1)

@@ -95,8 +95,8 @@ Public Class DOORS
                     Return False
                 End If
             End If
+            Return GetResultFromDOORS(errorMessage)
         End SyncLock
-        Return GetResultFromDOORS(errorMessage)
     End Function
 
     ''' <summary>
@@ -681,7 +681,7 @@ Public Class DOORS
                 End If
                 Return ex.Message
             Finally
-                reader.Close()
+                If reader IsNot Nothing Then reader.Close()
             End Try
 
         Else
@@ -770,7 +770,7 @@ Public Class DOORS
         Dim keys As String()
         errorMessage = String.Empty
         ' getting the DOORS registry key
-        doorsRegKey = Registry.LocalMachine.OpenSubKey("Software\Telelogic\DOORS", True)
+        doorsRegKey = Registry.LocalMachine.OpenSubKey("Software\Telelogic\DOORS")
         If (doorsRegKey IsNot Nothing) Then
             keys = doorsRegKey.GetSubKeyNames()
             For Each name As String In keys
