@@ -122,6 +122,18 @@ Public Class WitTabTests
     End Sub
 
     ''' <summary>
+    ''' On a work item opened without query results, Copy Work Item asks for them and copies nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub CopyWithoutQueryResultsAsksForThem()
+        OpenTab(1, False)
+
+        Click("Copy Work Item")
+
+        Assert.Equal({_messages.GetString("TFSWITDOCERROR")}, _texts)
+    End Sub
+
+    ''' <summary>
     ''' Text dragged onto the list is accepted; dropped DOORS URLs link task 3 to objects 2 and 3, and
     ''' DOORS records both links.
     ''' </summary>
@@ -162,20 +174,36 @@ Public Class WitTabTests
         Assert.Empty(DoorsObject(5).Elements("TfsLink"))
     End Sub
 
+    ''' <summary>
+    ''' When DOORS no longer has a dropped object, the user may go on without its information; a link
+    ''' the work item already has is then still not made twice.
+    ''' </summary>
+    <Fact>
+    Public Sub DropWithoutDoorsInformationAddsNoDuplicateLink()
+        OpenTab(1)
+        ChangeDoorsObject1(Sub(doorsObject) doorsObject.Remove())
+
+        Drag("OnDragDrop", Url1)
+
+        Assert.Contains(_messages.GetString("CREATEWITLINKAFTERDRAGDROPERROR3"), _texts(0))
+        Assert.StartsWith(_messages.GetString("CREATEWORKITEMLINKMESSAGE1") + " " + Url1, _texts(1))
+        Assert.Equal({Url1}, WorkItem(1).Elements("Hyperlink").Select(Function(link) link.@location))
+    End Sub
+
 #End Region
 
 #Region "Helpers"
 
     ''' <summary>
-    ''' Does the work item form's part on the fresh sample: a results document open in the document
-    ''' service, which the form's services reach through the DTE; the tab sited, bound to the work item
-    ''' and loaded.
+    ''' Does the work item form's part on the fresh sample: a results document (unless withResults is
+    ''' False) open in the document service, which the form's services reach through the DTE; the tab
+    ''' sited, bound to the work item and loaded.
     ''' </summary>
-    Private Sub OpenTab(ByVal workItemId As Integer)
+    Private Sub OpenTab(ByVal workItemId As Integer, Optional ByVal withResults As Boolean = True)
         Sample.Reset()
         Dim collection As New TfsTeamProjectCollection(New Uri("http://localhost:8080/tfs/DefaultCollection"))
         Dim documentService As New DocumentService()
-        documentService.AddDocument(New QueryResultsDocument(collection, "DoorsDemo", "All Work Items", "SELECT [System.Id] FROM WorkItems"))
+        If withResults Then documentService.AddDocument(New QueryResultsDocument(collection, "DoorsDemo", "All Work Items", "SELECT [System.Id] FROM WorkItems"))
         Dim services As New ServiceContainer()
         services.AddService(GetType(EnvDTE.DTE), New Dte(documentService).GetTransparentProxy())
         _tab = New WITTabControl()

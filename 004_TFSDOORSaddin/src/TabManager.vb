@@ -764,7 +764,7 @@ Public Class TabManager
                 _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.RETRIEVEDOORSINFOERROR1)
                 Throw New AddinException(TFS_Doors_ErrorCode.DXLException, errorMessage)
 
-            Catch ex2 As Exception
+            Catch ex2 As Exception When Not TypeOf ex2 Is AddinException
                 errorMessage = Utils.CenterMessage(_addinManager.GetString("CREATEWITLINKAFTERDRAGDROPERROR3"), " ", _addinManager.GetString("CREATEWITLINKAFTERDRAGDROPERROR4"), " ", "  " & _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4"))
                 results = MessageBox.Show(errorMessage, "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If results = Windows.Forms.DialogResult.No Then
@@ -842,8 +842,8 @@ Public Class TabManager
 
 
         ' The URL used for the duplicate check and for the new link comes from the XML, not
-        ' from the url parameter.
-        message = xmlDocument.DocumentElement.Attributes.ItemOf("URL").Value.ToString()
+        ' from the url parameter, unless the user went on without the XML (Ignore).
+        message = If(results = DialogResult.Ignore, url, xmlDocument.DocumentElement.Attributes.ItemOf("URL").Value.ToString())
         If IsDuplicateDoorsLink(tempWokItem, message) = True Then
             MessageBox.Show(_addinManager.GetString("CREATEWORKITEMLINKMESSAGE1") & " " & message & Microsoft.VisualBasic.vbCrLf & " " & _addinManager.GetString("CREATEWORKITEMLINKMESSAGE2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
             errorMessage = _addinManager.GetString("CREATEWORKITEMLINKMESSAGE3") & " " & message & Microsoft.VisualBasic.vbCrLf & _addinManager.GetString("CREATEWORKITEMLINKMESSAGE2")
@@ -871,6 +871,7 @@ Public Class TabManager
         Dim doorsResult As DialogResult = Nothing
         Dim errorMessage As String = String.Empty
         Dim source As StringBuilder = New StringBuilder()
+        If _activeDocument Is Nothing Then Throw New AddinException(TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
         Dim teamProjectCollection As TfsTeamProjectCollection = CType(CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection, TfsTeamProjectCollection)
         Dim newItem As IWorkItemDocument = Nothing
         Dim result As Boolean = False
@@ -910,16 +911,16 @@ Public Class TabManager
                 newItem.Save()
                 _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.WITCREATEDWITHID & " " & newItem.Item.Id.ToString & vbCrLf & count.ToString & " " & My.Resources.DOORSLINKCOPIED)
                 MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE3") & " " & newItem.Item.Id.ToString & vbCrLf & String.Format(_addinManager.GetString("COPYWORKITEMMESSAGE4"), count.ToString()), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Catch ex As Exception
-                ' Any failure while copying falls back to filling required fields from the
-                ' source work item and saving.
+            Catch ex As Exception When newItem IsNot Nothing
+                ' Any failure while copying, once the new item exists, falls back to filling
+                ' required fields from the source work item and saving.
                 FillRequieredWorkItemValues(newItem, source)
             End Try
         Finally
 
             ' The release is paired with CreateWorkItem, which was called with Me as the
             ' owner. It runs on every exit, including Exit Sub and Return.
-            newItem.Release(Me)
+            If newItem IsNot Nothing Then newItem.Release(Me)
         End Try
 
     End Sub

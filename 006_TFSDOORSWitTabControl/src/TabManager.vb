@@ -804,8 +804,8 @@ Public Class TabManager
     Catch excp As Exception
       ' No DOORS result... read the requirement information instead.
       Try
-        ' Any exception in this block, including the AddinExceptions thrown in it, lands in the
-        ' catch below and leads to the Yes/No prompt.
+        ' Any exception in this block but the AddinExceptions thrown in it lands in the catch
+        ' below and leads to the Yes/No prompt.
         If (doorsUrl.Length > 0) Then
           configuredDoorsInfo = Me.DoorsClass.GetRequirementInfo(doorsUrl, 2, errorMessage)
           If (errorMessage.Equals("Could Not Connect To DOORS")) Then
@@ -824,7 +824,7 @@ Public Class TabManager
                       Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.DOORS_NOT_CONNECTED, errorMessage)
 
         End If
-      Catch excp2 As Exception
+      Catch excp2 As Exception When Not TypeOf excp2 Is TFS_DOORS_addin.AddinException
 
         errorMessage = Utils.CenterMessage(_addinManager.GetString("CREATEWITLINKAFTERDRAGDROPERROR3"), " ", _addinManager.GetString("CREATEWITLINKAFTERDRAGDROPERROR4"), " ", "  " + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4"))
 
@@ -895,8 +895,9 @@ Public Class TabManager
     Dim outUrl As String = String.Empty
 
     outUrl = String.Empty
-    ' The link URL comes from the XML's URL attribute, not from the url argument.
-    outUrl = xmlDocument.DocumentElement.Attributes("URL").Value.ToString()
+    ' The link URL comes from the XML's URL attribute, not from the url argument, unless the user
+    ' went on without the XML (Ignore).
+    outUrl = If(results = DialogResult.Ignore, url, xmlDocument.DocumentElement.Attributes("URL").Value.ToString())
 
     ' An existing link counts as success. True is returned, so callers save and register the
     ' link in DOORS again.
@@ -942,6 +943,7 @@ Public Class TabManager
     Dim count As Integer
     ' The collection and project come from _activeDocument. The source item is _workItem, which
     ' is set through WorkItemDatasource.
+    If _activeDocument Is Nothing Then Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
     Dim originalProject As TfsTeamProjectCollection = CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection
     Dim newWorkItem As WorkItemDocument = Nothing
 
@@ -990,7 +992,7 @@ Public Class TabManager
 
       MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE3") & " " & newWorkItem.Item.Id.ToString() & vbCrLf & String.Format(_addinManager.GetString("COPYWORKITEMMESSAGE4"), count.ToString()), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-    Catch excp As Exception
+    Catch excp As Exception When newWorkItem IsNot Nothing
 
       ' After a failed save, the editable required fields are copied from _workItem and saving
       ' is tried again.
@@ -998,7 +1000,7 @@ Public Class TabManager
 
     Finally
       ' Finally also runs on the Exit Sub paths above.
-      newWorkItem.Release(Me)
+      If newWorkItem IsNot Nothing Then newWorkItem.Release(Me)
     End Try
 
   End Sub
