@@ -175,19 +175,20 @@ Public Class WitTabTests
     End Sub
 
     ''' <summary>
-    ''' When DOORS no longer has a dropped object, the user may go on without its information; a link
-    ''' the work item already has is then still not made twice.
+    ''' When DOORS cannot describe a dropped object, the user may go on without its information: task 3
+    ''' is linked to it through a proxy titled by its URL.
     ''' </summary>
     <Fact>
-    Public Sub DropWithoutDoorsInformationAddsNoDuplicateLink()
-        OpenTab(1)
-        ChangeDoorsObject1(Sub(doorsObject) doorsObject.Remove())
+    Public Sub DropWithoutDoorsInformationLinksTheObject()
+        Const url9 As String = "doors://localhost:36677/?module=00000020&object=9"
+        OpenTab(3)
 
-        Drag("OnDragDrop", Url1)
+        Drag("OnDragDrop", url9)
 
         Assert.Contains(_messages.GetString("CREATEWITLINKAFTERDRAGDROPERROR3"), _texts(0))
-        Assert.StartsWith(_messages.GetString("CREATEWORKITEMLINKMESSAGE1") + " " + Url1, _texts(1))
-        Assert.Equal({Url1}, WorkItem(1).Elements("Hyperlink").Select(Function(link) link.@location))
+        Dim link As XElement = WorkItem(3).Elements("Hyperlink").Single()
+        Assert.Equal(url9, link.@location)
+        Assert.Equal(url9, Field(WorkItem(CInt(link.@comment.Split("/"c).Last())), "Title"))
     End Sub
 
 #End Region

@@ -144,10 +144,10 @@ Partial Public Class AddinManager
             Else
                 Throw
             End If
-            ' A null-reference message is taken to mean the TFS connection was lost. Other
+            ' A null reference is taken to mean the TFS connection was lost. Other
             ' exceptions are logged only, and the method then returns whatever collection was
             ' found, possibly Nothing.
-            If ex.Message.Contains("Object reference not set to an instance of an object.") = True Then
+            If TypeOf ex Is NullReferenceException Then
                 _menuForm.IsTFSClosed = True
                 _menuForm.Close()
                 Throw New AddinException(TFS_Doors_ErrorCode.TFSClosedException, _resourceManager.GetString("TFSSERVERCONNECTIONERROR"))
@@ -857,10 +857,10 @@ Partial Public Class AddinManager
                                     If Not TypeOf (ex) Is AddinException Then
                                         TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHLINKERROR + ex.Message)
                                     End If
-                                    ' Only a null-reference message triggers a fresh collection
+                                    ' Only a null reference triggers a fresh collection
                                     ' lookup. If that lookup fails, TFS is treated as closed. Any
                                     ' other exception only skips this link and the loop goes on.
-                                    If ex.Message.Contains("Object reference not set to an instance of an object.") Then
+                                    If TypeOf ex Is NullReferenceException Then
                                         Try
                                             projectCollection = GetTeamProjectCollection()
                                         Catch exception As Exception

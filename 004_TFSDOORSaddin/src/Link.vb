@@ -215,6 +215,9 @@ Public Class Link
             SetChangedFieldValue(proxy, "Time Spent At TFS", "0")
             If results <> DialogResult.Ignore Then
                 SetData(proxy, xmlDocument.DocumentElement)
+            Else
+                ' Without DOORS data the proxy is titled by the object's URL.
+                proxy.Title = url
             End If
             proxy.Save()
             _addinManager.WriteVerbroseLogMessage(MethodBase.GetCurrentMethod(), My.Resources.DOORSPROXYWITCREATED + " " + Convert.ToString(proxy.Id))
