@@ -263,8 +263,6 @@ Public Class DOORSTFSBridge
     Public Sub SetResult(ByVal workITemData As String, ByRef errorMessage As String)
         Dim result As String = String.Empty
 
-        Dim resultText As String = String.Empty
-
         errorMessage = String.Empty
         ' Connect to DOORS and check errormessage
         If Connect(0, errorMessage) Then

@@ -118,18 +118,10 @@ Public Class LinkCreation
                                ByRef errorMessage As String) As Boolean
 
         Dim link As Link = Nothing
-        Dim linkRef As Hyperlink = Nothing
-        Dim extLink As ExternalLink = Nothing
         Dim regLinkType As RegisteredLinkType = Nothing
-        Dim ec As Microsoft.VisualStudio.TeamFoundation.WorkItemTracking.IWorkItemDocument = Nothing
-        Dim linkSuppressWorkItem As WorkItem = Nothing
-        Dim xmlAttributes As XmlAttributeCollection = Nothing
-        Dim uRLName As String = String.Empty
-        Dim linkText As String = String.Empty
         Dim linkUrl As String = String.Empty
         Dim linkStatus As Boolean = False
 
-        uRLName = "DoorsLinkType"
         linkUrl = doorsUrl
         ' The store must have the "Workitem Hyperlink" link type registered. Without it no proxy
         ' is created, nothing is saved, and False is returned.

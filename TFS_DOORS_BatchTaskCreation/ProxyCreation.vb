@@ -124,9 +124,7 @@ Public Class ProxyCreation
         Dim areaPath As String = GetProjectName(workItem)
         Dim doorsProxyPath As String = String.Empty
         Dim strMessage As String = String.Empty
-        Dim project As Project = Nothing
         Dim doorsProxyCreationStatus As Boolean = False
-        Dim doorsProxyLink As RelatedLink = Nothing
 
         ' This lookup sits outside the Try, so any exception from it reaches the caller.
         Dim proxyWorkItemType As WorkItemType = workItem.Project.WorkItemTypes("DoorsProxy")

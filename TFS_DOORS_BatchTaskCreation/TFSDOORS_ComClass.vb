@@ -86,12 +86,10 @@ Public Class TFSDOORS_ComClass
 
     'Creates an instance of DOORSTFSBridge Class
     Public Sub Connect()
-        Dim doors As DOORSTFSBridge = Nothing
         Dim result As String = String.Empty
 
         Try
-            doors = New DOORSTFSBridge()
-            _doors = doors
+            _doors = New DOORSTFSBridge()
             _doors.Connect(0, result)
             _addinManager.WriteInformationLogMessage(MethodBase.GetCurrentMethod(), My.Resources.DOORSCONNECTED)
         Catch ex As Exception
@@ -528,7 +526,6 @@ Public Class TFSDOORS_ComClass
     ''' </summary>
     ''' <returns>Work Item Url</returns>
     Private Function GetWorkItemUrl() As String
-        Dim workItemCount As Integer = 0
         Dim teamProjectCollection As TfsTeamProjectCollection = Nothing
 
         Dim workItemUrl As String = String.Empty
