@@ -404,8 +404,8 @@ Public Class TFSDOORS_ComClass
         Dim attributeCollection As XmlAttributeCollection = Nothing
         Dim attributeName As String = String.Empty
         Dim attributeValue As String = String.Empty
-        Dim value As String = String.Empty
-        Dim title As String = String.Empty
+        Dim objectId As String = String.Empty
+        Dim moduleName As String = String.Empty
         Dim workItem As WorkItem = Nothing
 
         ' The last child named "Object Id" or "Module" wins. If either is missing, the title falls
@@ -414,15 +414,15 @@ Public Class TFSDOORS_ComClass
             attributeCollection = item.Attributes
             attributeName = attributeCollection.ItemOf("Name").Value
             attributeValue = attributeCollection.ItemOf("Value").Value
-            If (attributeName.Equals("Object Id")) Then value = attributeValue
-            If (attributeName.Equals("Module")) Then title = attributeValue
+            If (attributeName.Equals("Object Id")) Then objectId = attributeValue
+            If (attributeName.Equals("Module")) Then moduleName = attributeValue
         Next
 
         ' The project must define a "Task" type, otherwise this throws and ends the run.
-        Dim workItemTypeName As WorkItemType = _project.WorkItemTypes.Item("Task")
+        Dim taskType As WorkItemType = _project.WorkItemTypes.Item("Task")
 
-        workItem = New WorkItem(workItemTypeName)
-        workItem.Title = title & ": " & value
+        workItem = New WorkItem(taskType)
+        workItem.Title = moduleName & ": " & objectId
 
         ' Saving first gives the item an Id, which the link URL built in CreateLink needs.
         workItem.Save()
