@@ -127,7 +127,6 @@ Public Class LinkCreation
         ' is created, nothing is saved, and False is returned.
         regLinkType = workItem.Store.RegisteredLinkTypes("Workitem Hyperlink")
         If regLinkType Is Nothing Then
-            '(3.1.4.4)
             _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
             Return False
         End If
@@ -139,9 +138,8 @@ Public Class LinkCreation
             link = New Hyperlink(linkUrl)
             If Not (link Is Nothing) Then
 
-                ' (3.1.4.1) create DoorsProxyWit2
+                ' create DoorsProxyWit2
                 DOORSProxyWITClassObject = New ProxyCreation()
-                '(3.1.4.1.1)
                 linkStatus = DOORSProxyWITClassObject.CreateProxyWorkItem(workItem, teamProjectCollection, errorMessage)
 
                 ' SetData and the comment run only when the proxy was created. The comment then
@@ -161,7 +159,6 @@ Public Class LinkCreation
                 linkStatus = False
             End If
         Catch ex As Exception
-            '(3.1.4.3) 
             linkStatus = False
             errorMessage = ex.Message
             _addinManager.WriteErrorLogMessage(MethodBase.GetCurrentMethod(), errorMessage)
