@@ -406,7 +406,7 @@ Public Class MigrationWizard
         Dim errorMessage As String = String.Empty
         Dim messageString As String = 0
         Dim arrMessage As String()
-        Dim arrString As String
+        Dim messagePrefix As String
         ' Splits on colon or tab, so "TF30063: ..." gives "TF30063". "Invalid URI: Invalid port
         ' specified." gives "Invalid URI", which falls to Case Else and is then matched on the
         ' full message.
@@ -423,8 +423,8 @@ Public Class MigrationWizard
             Case "TF400324"
                 errorMessage = _resourceManager.GetString("TFSERROR4")
             Case Else
-                arrString = messageString.Substring(0, 2)
-                If arrString.Equals("TF") Then
+                messagePrefix = messageString.Substring(0, 2)
+                If messagePrefix.Equals("TF") Then
                     errorMessage = _resourceManager.GetString("TFSERROR") + vbCrLf + exceptionMessage
                 ElseIf exceptionMessage.Equals("Invalid URI: Invalid port specified.") Then
                     errorMessage = _resourceManager.GetString("INVALIDPORT")
