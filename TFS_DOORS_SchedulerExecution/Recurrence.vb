@@ -1,5 +1,5 @@
 ''' <summary>
-''' Recurrence codes as the scheduler tab (005) stores them in the scheduler info file.
+''' Recurrence codes as the scheduler tab stores them in the scheduler info file.
 ''' </summary>
 Public NotInheritable Class Recurrence
 
