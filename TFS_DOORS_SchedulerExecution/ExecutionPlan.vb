@@ -94,13 +94,13 @@ Public Class ExecutionPlan
     ''' </summary>
     Private Shared Function ProcessWorkItem(ByRef workItemXmlNode As XmlNode) As Task
         ' Child layout used here: 0 task id, 1 scheduled flag, 2 start time, 3 the flag read
-        ' into isOneTimeTask, 4 recurrence type. A false value in child 3 routes to the
+        ' into isRecurringTask, 4 recurrence type. A false value in child 3 routes to the
         ' one-time builder.
         Dim task As Task = Nothing
         Dim isSchedueledToday As Boolean = False
-        Dim lastSuccessfulRunDate As DateTime = Nothing
+        Dim startTime As DateTime = Nothing
         Dim time As TimeSpan = Nothing
-        Dim isOneTimeTask As Boolean = False
+        Dim isRecurringTask As Boolean = False
 
 
         isSchedueledToday = CBool(workItemXmlNode.ChildNodes(1).InnerText)
@@ -108,17 +108,17 @@ Public Class ExecutionPlan
             Return Nothing
         End If
 
-        lastSuccessfulRunDate = CDate(workItemXmlNode.ChildNodes(2).InnerText)
+        startTime = CDate(workItemXmlNode.ChildNodes(2).InnerText)
         ' Child 2 is the start time in the builders below. A start date after today gives a
         ' positive difference and the task is skipped; starting tomorrow gives TotalDays = 1.
-        time = lastSuccessfulRunDate.Date - System.DateTime.Now.Date
+        time = startTime.Date - System.DateTime.Now.Date
 
         If (time.TotalDays > 0) Then
             Return Nothing
         End If
 
-        isOneTimeTask = CBool(workItemXmlNode.ChildNodes(3).InnerText)
-        If (Not isOneTimeTask) Then
+        isRecurringTask = CBool(workItemXmlNode.ChildNodes(3).InnerText)
+        If (Not isRecurringTask) Then
             task = ProcessOneTimeWorkItem(workItemXmlNode)
             Return task
         Else
