@@ -309,31 +309,31 @@ Public Class ExecutionPlan
     ''' </summary>
     Public Shared Function ReadSchedulerInfoFilePath() As String
 
-        Dim result As String = Nothing
-        Dim registryValue As String = Nothing
+        Dim configurationFilePath As String = Nothing
+        Dim schedulerInfoFilePath As String = Nothing
         Dim xmlDoc As XmlDocument = Nothing
         Dim xmlNode As XmlNode = Nothing
 
 
-        registryValue = String.Empty
+        schedulerInfoFilePath = String.Empty
         xmlNode = Nothing
         ' The registry value under HKLM points to the configuration file. A missing value
         ' becomes an empty string, File.Exists fails and Nothing is returned.
-        result = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))
+        configurationFilePath = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))
 
-        If (File.Exists(result)) Then
+        If (File.Exists(configurationFilePath)) Then
             xmlDoc = New XmlDocument
             xmlDoc.XmlResolver = Nothing
-            xmlDoc.Load(result)
+            xmlDoc.Load(configurationFilePath)
             ' The scheduler info path is the first attribute of the root's second child, so
             ' this file is read by position too. Load errors here are not caught.
             xmlNode = xmlDoc.DocumentElement.ChildNodes(1)
-            registryValue = xmlNode.Attributes(0).InnerText
+            schedulerInfoFilePath = xmlNode.Attributes(0).InnerText
 
             xmlDoc.RemoveAll()
             xmlDoc = Nothing
 
-            Return registryValue
+            Return schedulerInfoFilePath
         End If
 
         Return Nothing
