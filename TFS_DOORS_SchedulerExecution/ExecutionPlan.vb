@@ -27,7 +27,7 @@ Public Class ExecutionPlan
 
         Dim xmlDoc As New XmlDocument
 
-        Dim _scheduledTaskList As ScheduleledTasks = Nothing
+        Dim scheduledTaskList As ScheduleledTasks = Nothing
         Dim xmlFilePath As String = Nothing
         Dim task As Task = Nothing
         Dim workItemsXmlNode As XmlNodeList = Nothing
@@ -60,7 +60,7 @@ Public Class ExecutionPlan
         ' The order of child elements in the file must not change.
         workItemsXmlNode = xmlDoc.GetElementsByTagName("SchedulerInfo")
 
-        _scheduledTaskList = New ScheduleledTasks
+        scheduledTaskList = New ScheduleledTasks
 
         '' ''Iterating through the tasks under the scheduler info tag
         _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.SCHEDULEDTODAY)
@@ -71,7 +71,7 @@ Public Class ExecutionPlan
             If task IsNot Nothing Then
                 ' Only tasks due today are kept. The rest are disposed at once.
                 If task.IsTodaysTask(DateTime.Now) Then
-                    _scheduledTaskList.Add(task)
+                    scheduledTaskList.Add(task)
                     _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.TASK + (" " + (task.TaskId.ToString())))
                 Else
                     task.Dispose()
@@ -83,7 +83,7 @@ Public Class ExecutionPlan
 
         ' The plan date is updated only when the save reports success. After a failed save it
         ' keeps its previous value.
-        If Scheduler.IsScheduleledTasksSaved(_scheduledTaskList) Then
+        If Scheduler.IsScheduleledTasksSaved(scheduledTaskList) Then
             _LastExecutionPlanDate = DateTime.Now
             _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.UPDATEDPLANEXECUTEDDATE)
         End If
