@@ -93,8 +93,8 @@ Public Class WeeklyRecurrence
         weekNumber = 0
         ' The day bit is 2^(6 - DayOfWeek): Sunday is 64, Monday 32, down to Saturday at 1. A
         ' Monday-and-Wednesday mask is 32 + 8 = 40.
-        Dim weeklyRecurrence As Integer = CType((2 ^ (7 - (referenceDate.DayOfWeek + 1))), Integer)
-        Dim result As Integer = weeklyRecurrence And _bitMask
+        Dim dayBit As Integer = CType((2 ^ (7 - (referenceDate.DayOfWeek + 1))), Integer)
+        Dim result As Integer = dayBit And _bitMask
 
         If result = 0 Then
             Return False
