@@ -351,15 +351,12 @@ Public Class Execution
     ' <returns> return true if synchronization completed with success and update link comment with workItem else false</returns>
     Private Function SynchronizeWorkItemWithScheduler(workItemTask As Task) As Boolean
         Dim errorMessage As String = String.Empty
-        Dim workItemCount As Integer = 0
         workItemTask.WorkItem = GetWorkItem(workItemTask)
         ' GetWorkItem returns Nothing when authentication or lookup fails; the task then counts as
         ' not completed.
         If workItemTask.WorkItem Is Nothing Then
             Return False
         End If
-
-        Dim currentLinkCount As Integer = 0
 
         Try
             ' A work item with no links has nothing to synchronize, so the task ends as not
@@ -653,7 +650,6 @@ Public Class Execution
 
     ' Method to get workItem Url
     Private Function GetWorkItemUrl(tfsUrl As String) As String
-        Dim index As Integer = 0
         Dim tfsProjectCollection As TfsTeamProjectCollection = Nothing
         Dim urlWorkItem As String = String.Empty
 
@@ -674,7 +670,6 @@ Public Class Execution
             Dim settingsPath As String = String.Empty
             Dim knots As XmlNodeList = Nothing
             Dim taskId As String = String.Empty
-            Dim result As Boolean = False
             Dim node As XmlNode
 
             doc = New XmlDocument()
