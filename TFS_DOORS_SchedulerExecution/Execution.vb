@@ -437,7 +437,7 @@ Public Class Execution
         Dim synchronizationResult As New Text.StringBuilder()
         Dim lastSyncStatus As String = "Failed" 'Read If Synchronization successful
 
-        Dim timeSpentAtDOORS As DateTime = Nothing 'Start time of the link creation in DOORS
+        Dim doorsStartTime As DateTime = Nothing 'Start time of the link creation in DOORS
 
         Dim timeSpentInDOORS As TimeSpan = Nothing 'Read Time Spent for Copy to DOORS
         Dim timeSpentInWorkItem As TimeSpan = Nothing 'Read Time Spent for Link To WorkItem
@@ -446,7 +446,7 @@ Public Class Execution
         Dim minutesAtDoors As Double = 0.0
         Dim minutesInWorkItem As Double = 0.0
         Dim totalTime As Double = 0.0
-        Dim timeString As String = String.Empty
+        Dim linkComment As String = String.Empty
 
         Dim linkWorkItem As WorkItem = Nothing
         Dim workItemId As Integer = 0
@@ -501,15 +501,15 @@ Public Class Execution
                         ' The URL given to DOORS is the collection URI followed by the project and
                         ' a work item anchor. For work item 42 in project P, it ends with
                         ' "/P/_workItems#id=42&_a=edit".
-                        timeSpentAtDOORS = Now
+                        doorsStartTime = Now
                         ' Synchronize the link
                         DoorsClass.CreateWorkItemLinkInBatchMode(workItemtask.DoorsLink.GetTargetUrl(), workItem,
                                                                  GetWorkItemUrl(_tfsUrl) + "/" + workItem.Project.Name + "/_workItems#id=" + Convert.ToString(workItem.Id) + "&_a=edit", 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
 
                         ' If the scheduler call reported 2 minutes and this DOORS call took 30
                         ' seconds, the DOORS total becomes 2:30.
-                        timeSpentInDOORS = timeSpentInDOORS + Now.Subtract(timeSpentAtDOORS)
-                        timeSpentAtDOORS = Nothing
+                        timeSpentInDOORS = timeSpentInDOORS + Now.Subtract(doorsStartTime)
+                        doorsStartTime = Nothing
 
                         If errorMessage.Length > 0 Then
                             lastSyncStatus = "Failed"
@@ -554,13 +554,13 @@ Public Class Execution
                     End If
 
                     'get workItem id from workItemLinkComment
-                    timeString = workItemtask.DoorsLink.Link.Comment
+                    linkComment = workItemtask.DoorsLink.Link.Comment
                     ' The link comment must end with "/" and an integer id; for example, ".../123"
                     ' gives 123. With no "/", the whole comment is parsed. Any non-number throws
                     ' and is wrapped below.
-                    hyperLinkPosition = timeString.LastIndexOf("/"c)
-                    timeString = timeString.Substring(hyperLinkPosition + 1, timeString.Length - hyperLinkPosition - 1)
-                    workItemId = Convert.ToInt32(timeString)
+                    hyperLinkPosition = linkComment.LastIndexOf("/"c)
+                    linkComment = linkComment.Substring(hyperLinkPosition + 1, linkComment.Length - hyperLinkPosition - 1)
+                    workItemId = Convert.ToInt32(linkComment)
 
                     tfsProjectCollection = workItem.Store.TeamProjectCollection
                     ' set the fields of task work item
