@@ -668,7 +668,7 @@ Public Class Execution
 
             Dim doc As XmlDocument
             Dim settingsPath As String = String.Empty
-            Dim knots As XmlNodeList = Nothing
+            Dim schedulerInfoNodes As XmlNodeList = Nothing
             Dim taskId As String = String.Empty
             Dim node As XmlNode
 
@@ -679,15 +679,15 @@ Public Class Execution
                 ' Load XML file in XmlDocument
                 settingsPath = ExecutionPlan.ReadSchedulerInfoFilePath()
                 doc.Load(settingsPath)
-            Catch generatedExceptionName As Exception
+            Catch ex As Exception
                 _addinManager.WriteErrorLogMessage(TFS_Doors_Application.Scheduler, MethodBase.GetCurrentMethod(), My.Resources.UNABLETOLOADXML)
             End Try
 
             taskId = task.TaskId
 
             ' returns a collection of nodes which represent the ScheduleInfo
-            knots = doc.GetElementsByTagName("SchedulerInfo")
-            For Each node In knots
+            schedulerInfoNodes = doc.GetElementsByTagName("SchedulerInfo")
+            For Each node In schedulerInfoNodes
                 ' Update last sync time
                 If node.FirstChild.InnerText = taskId Then
                     node.ChildNodes(12).InnerText = Timer._currentTime.ToString("O")
