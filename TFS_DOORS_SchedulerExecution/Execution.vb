@@ -351,15 +351,12 @@ Public Class Execution
     ' <returns> return true if synchronization completed with success and update link comment with workItem else false</returns>
     Private Function SynchronizeWorkItemWithScheduler(workItemTask As Task) As Boolean
         Dim errorMessage As String = String.Empty
-        Dim workItemCount As Integer = 0
         workItemTask.WorkItem = GetWorkItem(workItemTask)
         ' GetWorkItem returns Nothing when authentication or lookup fails; the task then counts as
         ' not completed.
         If workItemTask.WorkItem Is Nothing Then
             Return False
         End If
-
-        Dim currentLinkCount As Integer = 0
 
         Try
             ' A work item with no links has nothing to synchronize, so the task ends as not
@@ -440,7 +437,7 @@ Public Class Execution
         Dim synchronizationResult As New Text.StringBuilder()
         Dim lastSyncStatus As String = "Failed" 'Read If Synchronization successful
 
-        Dim timeSpentAtDOORS As DateTime = Nothing 'Start time of the link creation in DOORS
+        Dim doorsStartTime As DateTime = Nothing 'Start time of the link creation in DOORS
 
         Dim timeSpentInDOORS As TimeSpan = Nothing 'Read Time Spent for Copy to DOORS
         Dim timeSpentInWorkItem As TimeSpan = Nothing 'Read Time Spent for Link To WorkItem
@@ -449,7 +446,7 @@ Public Class Execution
         Dim minutesAtDoors As Double = 0.0
         Dim minutesInWorkItem As Double = 0.0
         Dim totalTime As Double = 0.0
-        Dim timeString As String = String.Empty
+        Dim linkComment As String = String.Empty
 
         Dim linkWorkItem As WorkItem = Nothing
         Dim workItemId As Integer = 0
@@ -504,15 +501,15 @@ Public Class Execution
                         ' The URL given to DOORS is the collection URI followed by the project and
                         ' a work item anchor. For work item 42 in project P, it ends with
                         ' "/P/_workItems#id=42&_a=edit".
-                        timeSpentAtDOORS = Now
+                        doorsStartTime = Now
                         ' Synchronize the link
                         DoorsClass.CreateWorkItemLinkInBatchMode(workItemtask.DoorsLink.GetTargetUrl(), workItem,
                                                                  GetWorkItemUrl(_tfsUrl) + "/" + workItem.Project.Name + "/_workItems#id=" + Convert.ToString(workItem.Id) + "&_a=edit", 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
 
                         ' If the scheduler call reported 2 minutes and this DOORS call took 30
                         ' seconds, the DOORS total becomes 2:30.
-                        timeSpentInDOORS = timeSpentInDOORS + Now.Subtract(timeSpentAtDOORS)
-                        timeSpentAtDOORS = Nothing
+                        timeSpentInDOORS = timeSpentInDOORS + Now.Subtract(doorsStartTime)
+                        doorsStartTime = Nothing
 
                         If errorMessage.Length > 0 Then
                             lastSyncStatus = "Failed"
@@ -557,13 +554,13 @@ Public Class Execution
                     End If
 
                     'get workItem id from workItemLinkComment
-                    timeString = workItemtask.DoorsLink.Link.Comment
+                    linkComment = workItemtask.DoorsLink.Link.Comment
                     ' The link comment must end with "/" and an integer id; for example, ".../123"
                     ' gives 123. With no "/", the whole comment is parsed. Any non-number throws
                     ' and is wrapped below.
-                    hyperLinkPosition = timeString.LastIndexOf("/"c)
-                    timeString = timeString.Substring(hyperLinkPosition + 1, timeString.Length - hyperLinkPosition - 1)
-                    workItemId = Convert.ToInt32(timeString)
+                    hyperLinkPosition = linkComment.LastIndexOf("/"c)
+                    linkComment = linkComment.Substring(hyperLinkPosition + 1, linkComment.Length - hyperLinkPosition - 1)
+                    workItemId = Convert.ToInt32(linkComment)
 
                     tfsProjectCollection = workItem.Store.TeamProjectCollection
                     ' set the fields of task work item
@@ -653,7 +650,6 @@ Public Class Execution
 
     ' Method to get workItem Url
     Private Function GetWorkItemUrl(tfsUrl As String) As String
-        Dim index As Integer = 0
         Dim tfsProjectCollection As TfsTeamProjectCollection = Nothing
         Dim urlWorkItem As String = String.Empty
 
@@ -672,9 +668,8 @@ Public Class Execution
 
             Dim doc As XmlDocument
             Dim settingsPath As String = String.Empty
-            Dim knots As XmlNodeList = Nothing
+            Dim schedulerInfoNodes As XmlNodeList = Nothing
             Dim taskId As String = String.Empty
-            Dim result As Boolean = False
             Dim node As XmlNode
 
             doc = New XmlDocument()
@@ -684,15 +679,15 @@ Public Class Execution
                 ' Load XML file in XmlDocument
                 settingsPath = ExecutionPlan.ReadSchedulerInfoFilePath()
                 doc.Load(settingsPath)
-            Catch generatedExceptionName As Exception
+            Catch ex As Exception
                 _addinManager.WriteErrorLogMessage(TFS_Doors_Application.Scheduler, MethodBase.GetCurrentMethod(), My.Resources.UNABLETOLOADXML)
             End Try
 
             taskId = task.TaskId
 
             ' returns a collection of nodes which represent the ScheduleInfo
-            knots = doc.GetElementsByTagName("SchedulerInfo")
-            For Each node In knots
+            schedulerInfoNodes = doc.GetElementsByTagName("SchedulerInfo")
+            For Each node In schedulerInfoNodes
                 ' Update last sync time
                 If node.FirstChild.InnerText = taskId Then
                     node.ChildNodes(12).InnerText = Timer._currentTime.ToString("O")

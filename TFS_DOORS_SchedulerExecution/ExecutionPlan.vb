@@ -27,7 +27,7 @@ Public Class ExecutionPlan
 
         Dim xmlDoc As New XmlDocument
 
-        Dim _scheduledTaskList As ScheduleledTasks = Nothing
+        Dim scheduledTaskList As ScheduleledTasks = Nothing
         Dim xmlFilePath As String = Nothing
         Dim task As Task = Nothing
         Dim workItemsXmlNode As XmlNodeList = Nothing
@@ -60,7 +60,7 @@ Public Class ExecutionPlan
         ' The order of child elements in the file must not change.
         workItemsXmlNode = xmlDoc.GetElementsByTagName("SchedulerInfo")
 
-        _scheduledTaskList = New ScheduleledTasks
+        scheduledTaskList = New ScheduleledTasks
 
         '' ''Iterating through the tasks under the scheduler info tag
         _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.SCHEDULEDTODAY)
@@ -71,7 +71,7 @@ Public Class ExecutionPlan
             If task IsNot Nothing Then
                 ' Only tasks due today are kept. The rest are disposed at once.
                 If task.IsTodaysTask(DateTime.Now) Then
-                    _scheduledTaskList.Add(task)
+                    scheduledTaskList.Add(task)
                     _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.TASK + (" " + (task.TaskId.ToString())))
                 Else
                     task.Dispose()
@@ -83,7 +83,7 @@ Public Class ExecutionPlan
 
         ' The plan date is updated only when the save reports success. After a failed save it
         ' keeps its previous value.
-        If Scheduler.IsScheduleledTasksSaved(_scheduledTaskList) Then
+        If Scheduler.IsScheduleledTasksSaved(scheduledTaskList) Then
             _LastExecutionPlanDate = DateTime.Now
             _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerExecution, MethodBase.GetCurrentMethod, My.Resources.UPDATEDPLANEXECUTEDDATE)
         End If
@@ -94,13 +94,13 @@ Public Class ExecutionPlan
     ''' </summary>
     Private Shared Function ProcessWorkItem(ByRef workItemXmlNode As XmlNode) As Task
         ' Child layout used here: 0 task id, 1 scheduled flag, 2 start time, 3 the flag read
-        ' into isOneTimeTask, 4 recurrence type. A false value in child 3 routes to the
+        ' into isRecurringTask, 4 recurrence type. A false value in child 3 routes to the
         ' one-time builder.
         Dim task As Task = Nothing
         Dim isSchedueledToday As Boolean = False
-        Dim lastSuccessfulRunDate As DateTime = Nothing
+        Dim startTime As DateTime = Nothing
         Dim time As TimeSpan = Nothing
-        Dim isOneTimeTask As Boolean = False
+        Dim isRecurringTask As Boolean = False
 
 
         isSchedueledToday = CBool(workItemXmlNode.ChildNodes(1).InnerText)
@@ -108,17 +108,17 @@ Public Class ExecutionPlan
             Return Nothing
         End If
 
-        lastSuccessfulRunDate = CDate(workItemXmlNode.ChildNodes(2).InnerText)
+        startTime = CDate(workItemXmlNode.ChildNodes(2).InnerText)
         ' Child 2 is the start time in the builders below. A start date after today gives a
         ' positive difference and the task is skipped; starting tomorrow gives TotalDays = 1.
-        time = lastSuccessfulRunDate.Date - System.DateTime.Now.Date
+        time = startTime.Date - System.DateTime.Now.Date
 
         If (time.TotalDays > 0) Then
             Return Nothing
         End If
 
-        isOneTimeTask = CBool(workItemXmlNode.ChildNodes(3).InnerText)
-        If (Not isOneTimeTask) Then
+        isRecurringTask = CBool(workItemXmlNode.ChildNodes(3).InnerText)
+        If (Not isRecurringTask) Then
             task = ProcessOneTimeWorkItem(workItemXmlNode)
             Return task
         Else
@@ -309,31 +309,31 @@ Public Class ExecutionPlan
     ''' </summary>
     Public Shared Function ReadSchedulerInfoFilePath() As String
 
-        Dim result As String = Nothing
-        Dim registryValue As String = Nothing
+        Dim configurationFilePath As String = Nothing
+        Dim schedulerInfoFilePath As String = Nothing
         Dim xmlDoc As XmlDocument = Nothing
         Dim xmlNode As XmlNode = Nothing
 
 
-        registryValue = String.Empty
+        schedulerInfoFilePath = String.Empty
         xmlNode = Nothing
         ' The registry value under HKLM points to the configuration file. A missing value
         ' becomes an empty string, File.Exists fails and Nothing is returned.
-        result = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))
+        configurationFilePath = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))
 
-        If (File.Exists(result)) Then
+        If (File.Exists(configurationFilePath)) Then
             xmlDoc = New XmlDocument
             xmlDoc.XmlResolver = Nothing
-            xmlDoc.Load(result)
+            xmlDoc.Load(configurationFilePath)
             ' The scheduler info path is the first attribute of the root's second child, so
             ' this file is read by position too. Load errors here are not caught.
             xmlNode = xmlDoc.DocumentElement.ChildNodes(1)
-            registryValue = xmlNode.Attributes(0).InnerText
+            schedulerInfoFilePath = xmlNode.Attributes(0).InnerText
 
             xmlDoc.RemoveAll()
             xmlDoc = Nothing
 
-            Return registryValue
+            Return schedulerInfoFilePath
         End If
 
         Return Nothing
