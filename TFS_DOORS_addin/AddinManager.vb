@@ -761,7 +761,7 @@ Partial Public Class AddinManager
                                             End If
                                             errorMessage = ""
                                             startTime = Now
-                                            DoorsClassObject.CreateWorkItemLink(targetUrl, workItemId, workItemUrl, 1, seriesnumber, errorMessage)
+                                            DoorsClassObject.CreateWorkItemLink(targetUrl, workItemId, workItemUrl, DOORS.TFS2DRS, seriesnumber, errorMessage)
                                             ' Adds the duration of the DOORS-side
                                             ' CreateWorkItemLink call to the DOORS time for this
                                             ' link. startTime is read just before the call, so
@@ -1322,7 +1322,7 @@ Partial Public Class AddinManager
                                         ' again for every link, so a lost connection can throw
                                         ' here in the middle of the loop.
                                         workitemurl = GetWorkItemUrl() + "/" + witDocument.Item.Project.Name + "/" + "_workItems" + "#id=" + Convert.ToString(witDocument.Item.Id) + "&_a=edit"
-                                        DoorsClassObject.CreateWorkItemLink(link_url, witDocument.Item, workitemurl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
+                                        DoorsClassObject.CreateWorkItemLink(link_url, witDocument.Item, workitemurl, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
                                         If errorMessage.Length() > 0 Then
                                             TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
                                             If errorMessage.Equals("Could Not Connect To DOORS") Then
@@ -1606,7 +1606,7 @@ Partial Public Class AddinManager
 
                         If linkCreationSucceeded Then
                             workitemurl = GetWorkItemUrl() + "/" + tempWorkItem.Project.Name + "/" + "_workItems" + "#id=" + Convert.ToString(tempWorkItem.Id) + "&_a=edit"
-                            DoorsClassObject.CreateWorkItemLink(link_url, tempWorkItem, workitemurl, 1, synchSeries, errorMessage)
+                            DoorsClassObject.CreateWorkItemLink(link_url, tempWorkItem, workitemurl, DOORS.TFS2DRS, synchSeries, errorMessage)
                             If errorMessage.Length > 0 Then
                                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
                                 If errorMessage.Equals("Could Not Connect To DOORS") Then

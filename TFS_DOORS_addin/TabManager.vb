@@ -352,7 +352,7 @@ Public Class TabManager
                             workItemUrl = GetWorkItemUrl(workItem) & "/" & workItem.Project.Name + "/_workItems#id=" & _
                                                    Convert.ToString(workItem.Id) & "&_a=edit"
                             timeHasBeenSpent = Now
-                            DoorsClass.CreateWorkItemLink(url, workItem, workItemUrl, 1, series, errorMessage)
+                            DoorsClass.CreateWorkItemLink(url, workItem, workItemUrl, DOORS.TFS2DRS, series, errorMessage)
                             ' Adds the duration of the DOORS write to whatever DOORS time the
                             ' link call already reported for this link.
                             timeSpentAtDoors = timeSpentAtDoors.Add(Now.Subtract(timeHasBeenSpent))
@@ -1045,7 +1045,7 @@ Public Class TabManager
                         End Try
                         workItemUrl = GetWorkItemUrl(destinationWorkItem) & "/" & destinationWorkItem.Project.Name + "/_workItems#id=" & _
                                                       Convert.ToString(destinationWorkItem.Id) & "&_a=edit"
-                        If DoorsClass.CreateWorkItemLink(url, destinationWorkItem, workItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage) Then
+                        If DoorsClass.CreateWorkItemLink(url, destinationWorkItem, workItemUrl, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage) Then
                             result = True
                             ' count includes only links where the DOORS-side write succeeded.
                             count += 1
