@@ -58,12 +58,10 @@ Public Class TabManager
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New()
-        Dim doors As DOORS = Nothing
         ' A TabManager cannot exist without its DOORS object. A failure here is logged and
         ' rethrown as a DXL error.
         Try
-            doors = New DOORS
-            _doors = doors
+            _doors = New DOORS
         Catch ex As Exception
             _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.OBJECTCREATIONERROR)
             Throw New AddinException(TFS_Doors_ErrorCode.DXLException, _addinManager.GetString("DOORSOBJECTERROR"))
@@ -94,7 +92,7 @@ Public Class TabManager
         ' The service also raises this event for documents that are not work item tracking
         ' documents; those are ignored.
         If TypeOf eventArgs.Document Is IWorkItemTrackingDocument Then
-            document = DirectCast(eventArgs.Document, IWorkItemTrackingDocument)
+            document = eventArgs.Document
             _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.SELECTIONCHANGED1 & " " & document.CanonicalId)
             DocumentAdded(document)
         End If
@@ -872,7 +870,7 @@ Public Class TabManager
         Dim errorMessage As String = String.Empty
         Dim source As StringBuilder = New StringBuilder()
         If _activeDocument Is Nothing Then Throw New AddinException(TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
-        Dim teamProjectCollection As TfsTeamProjectCollection = CType(CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection, TfsTeamProjectCollection)
+        Dim teamProjectCollection As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
         Dim newItem As IWorkItemDocument = Nothing
         Dim result As Boolean = False
         Dim count As Integer = 0
@@ -884,7 +882,7 @@ Public Class TabManager
                 ' The copy is created in the project of the tracked results document, with the
                 ' same type as the current work item. Field names therefore match in
                 ' FillRequieredWorkItemValues.
-                newItem = GetDocumentService.CreateWorkItem(teamProjectCollection, CType(_activeDocument, IWorkItemTrackingDocument).TeamProject,
+                newItem = GetDocumentService.CreateWorkItem(teamProjectCollection, _activeDocument.TeamProject,
                                                             _workItem.Type.Name, Me)
                 If Not newItem.IsLoaded Then
                     newItem.Load()
