@@ -204,7 +204,7 @@ Public Class TabManager
         Dim version As Integer = 0
         Dim doorsLink As Link = Nothing
         Dim errorMessage As String = String.Empty
-        Dim error2Message As StringBuilder = New StringBuilder()
+        Dim synchronizationErrors As StringBuilder = New StringBuilder()
         Dim attachementPath As String = String.Empty
         Dim documentService As DocumentService
         Dim teamProjectCollection As TfsTeamProjectCollection = Nothing
@@ -214,7 +214,6 @@ Public Class TabManager
         Dim tfsSynchTime As Double = 0
         Dim doorsSynchTime As Double = 0
         Dim totalTime As Double = 0
-        Dim householdLink As Boolean
         Dim workItemStore As WorkItemStore
         Dim workItemNumber As String = String.Empty
         Dim workItemDOORS As WorkItem = Nothing
@@ -223,10 +222,10 @@ Public Class TabManager
         ' resultMessage is not reset per link. When a link takes the code-1 path, the status
         ' written is whatever value was last set.
         Dim resultMessage As String = _addinManager.GetString("FAILEDMESSAGE")
-        Dim timeHasBeenSpent As Date
+        Dim startTime As Date
 
 
-        Dim timeSpentAtDoors, timeSpentAtTFS, totalTimeSpent As TimeSpan
+        Dim timeSpentAtDoors, timeSpentAtTFS As TimeSpan
         Dim rowCount As Integer = 0
         Try
             documentService = GetDocumentService()
@@ -288,7 +287,7 @@ Public Class TabManager
                         If Utils.IsDOORSUrl(linkUrl) Then
                             Try
 
-                                result = doorsLink.SynchronizeLink(documentService, teamProjectCollection, errorMessage, resultCode, error2Message, resultMessage, timeSpentAtDoors, timeSpentAtTFS)
+                                result = doorsLink.SynchronizeLink(documentService, teamProjectCollection, errorMessage, resultCode, synchronizationErrors, resultMessage, timeSpentAtDoors, timeSpentAtTFS)
 
                                 If Not result Then
 
@@ -305,8 +304,8 @@ Public Class TabManager
                                     ' rowCount counts only DOORS links whose synchronization
                                     ' returned False. Non-DOORS links are not counted.
                                     rowCount = rowCount + 1
-                                    If error2Message.Length > 0 Or rowCount > 0 Then
-                                        error2Message.Append("Synchronization is not completed for link : " & url & " of Workitem Id : " & Convert.ToString(workItem.Id)).Append(vbCrLf).Append(vbCrLf)
+                                    If synchronizationErrors.Length > 0 Or rowCount > 0 Then
+                                        synchronizationErrors.Append("Synchronization is not completed for link : " & url & " of Workitem Id : " & Convert.ToString(workItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                     End If
                                 End If
                             Catch ex As AddinException
@@ -349,12 +348,12 @@ Public Class TabManager
                             End If
                             workItemUrl = GetWorkItemUrl(workItem) & "/" & workItem.Project.Name + "/_workItems#id=" & _
                                                    Convert.ToString(workItem.Id) & "&_a=edit"
-                            timeHasBeenSpent = Now
+                            startTime = Now
                             DoorsClass.CreateWorkItemLink(url, workItem, workItemUrl, DOORS.TFS2DRS, series, errorMessage)
                             ' Adds the duration of the DOORS write to whatever DOORS time the
                             ' link call already reported for this link.
-                            timeSpentAtDoors = timeSpentAtDoors.Add(Now.Subtract(timeHasBeenSpent))
-                            timeHasBeenSpent = Nothing
+                            timeSpentAtDoors = timeSpentAtDoors.Add(Now.Subtract(startTime))
+                            startTime = Nothing
                             If errorMessage.Length > 0 Then
                                 resultMessage = _addinManager.GetString("FAILEDMESSAGE")
                                 If errorMessage.Equals("Could Not Connect To DOORS") Then
@@ -396,8 +395,8 @@ Public Class TabManager
                         ' Convert.ToInt32 throw, and the catch below turns that into
                         ' SYNCHRONIZEWORKITEMERROR4.
                         workItemNumber = externalLink.Comment
-                        Dim tempNumber As Integer = workItemNumber.LastIndexOf("/"c)
-                        workItemNumber = workItemNumber.Substring(tempNumber + 1, workItemNumber.Length - tempNumber - 1)
+                        Dim slashIndex As Integer = workItemNumber.LastIndexOf("/"c)
+                        workItemNumber = workItemNumber.Substring(slashIndex + 1, workItemNumber.Length - slashIndex - 1)
                         workItemID = Convert.ToInt32(workItemNumber)
                         If Not teamProjectCollection Is Nothing Then
 
@@ -457,7 +456,7 @@ Public Class TabManager
             ' failed. A run where some links succeeded, or where some links are not DOORS
             ' links, reports completion.
             If inWorkItem.Links.Count = rowCount Then
-                TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod(), System.Convert.ToString(error2Message))
+                TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod(), System.Convert.ToString(synchronizationErrors))
                 MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE7"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 MessageBox.Show(_addinManager.GetString("SYNCHRONIZECOMPLETED"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -588,7 +587,6 @@ Public Class TabManager
         Dim tempError As String = Nothing
         Dim requestType As Integer
         Dim supression As Boolean = False
-        Dim url As String
         Dim uri As String = String.Empty
 
 
@@ -874,7 +872,7 @@ Public Class TabManager
         Dim newItem As IWorkItemDocument = Nothing
         Dim result As Boolean = False
         Dim count As Integer = 0
-        Dim error1Message As String = String.Empty
+        Dim copyErrorMessage As String = String.Empty
         Dim resultMessage As DialogResult = DialogResult.None
         _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.COPYWIT)
         Try
@@ -889,20 +887,20 @@ Public Class TabManager
                 End If
                 newItem.Item.Title = _workItem.Title
                 source.Append("Title" & vbCrLf)
-                result = CopyDoorsLinksToWorkItem(newItem.Item, _workItem, error1Message, count)
+                result = CopyDoorsLinksToWorkItem(newItem.Item, _workItem, copyErrorMessage, count)
                 ' This exact text is set by CopyDoorsLinksToWorkItem when the user declines
                 ' copying. The new item is then left unsaved, and the Finally block still
                 ' releases it.
-                If error1Message.Equals("No Links Copied.") Then
-                    error1Message = _addinManager.GetString("COPYDOORSLINKTOWORKITEMERROR1")
+                If copyErrorMessage.Equals("No Links Copied.") Then
+                    copyErrorMessage = _addinManager.GetString("COPYDOORSLINKTOWORKITEMERROR1")
                     Exit Sub
                 End If
                 ' False here means no DOORS link was created, so the user decides whether the
                 ' new item is saved anyway.
                 If result = False Then
-                    Dim resu As DialogResult = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If resu.Equals(Windows.Forms.DialogResult.No) Then
-                        error1Message = _addinManager.GetString("COPYWORKITEMERROR1")
+                    Dim saveAnswer As DialogResult = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If saveAnswer.Equals(Windows.Forms.DialogResult.No) Then
+                        copyErrorMessage = _addinManager.GetString("COPYWORKITEMERROR1")
                         Return
                     End If
                 End If
