@@ -193,12 +193,12 @@ Partial Public Class AddinManager
         Dim serviceObject As Object
         serviceObject = Nothing
         service = Nothing
-        Dim w As Window = Nothing
+        Dim mainWindow As Window = Nothing
         Try
             ' Reading MainWindow is used only to find out whether Visual Studio has been disposed.
             ' The test compares the exception's message text, so it depends on the framework
             ' message language. Other exceptions here are ignored.
-            w = AddinObject.DTE.MainWindow
+            mainWindow = AddinObject.DTE.MainWindow
         Catch ex As Exception
             If ex.Message.Contains("Cannot access a disposed object.") Then
                 _menuForm.IsVisualStudioClosed = True
@@ -612,7 +612,7 @@ Partial Public Class AddinManager
         Dim documentService As DocumentService = Nothing
         Dim link As Microsoft.TeamFoundation.WorkItemTracking.Client.Link = Nothing
         Dim workItemDocument As IWorkItemDocument = Nothing
-        Dim workItemId As WorkItem = Nothing
+        Dim currentWorkItem As WorkItem = Nothing
         documentService = Nothing
         Dim numofTasksCreated As Integer = 0
         Dim successCollection As New Collection
@@ -637,8 +637,8 @@ Partial Public Class AddinManager
         Dim witID As Integer = 0
         Dim successfulMessage As String = String.Empty
         Dim workItemUrl As String = String.Empty
-        Dim doorsWindow As Boolean = False
-        Dim integerVar1 As Integer = 0
+        Dim linkExists As Boolean = False
+        Dim resultCode As Integer = 0
         Dim contributorSizeErrorCount As Integer = 0
 
         TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.PROCCESSINGWIT + item.Title)
@@ -656,17 +656,17 @@ Partial Public Class AddinManager
                 Throw New AddinException(TFS_Doors_ErrorCode.VisualStudioClosedException, _resourceManager.GetString("VISUALSTUDIOCLOSEDMESSAG1") + vbCrLf + _resourceManager.GetString("VISUALSTUDIOCLOSEDMESSAG2"))
             End Try
 
-            workItemId = item
+            currentWorkItem = item
             errorCount = 0
-            If Not workItemId Is Nothing Then
+            If Not currentWorkItem Is Nothing Then
                 ' A Links.Count of zero converts to False. A work item with no links is reported
                 ' as not synchronized and counted in noOfWITNotSync.
-                If workItemId.Links.Count Then
-                    For Each link In workItemId.Links
+                If currentWorkItem.Links.Count Then
+                    For Each link In currentWorkItem.Links
                         linkClassObject = New Link
-                        linkClassObject.Initalize(workItemId, link, DoorsClassObject, errorMessage)
-                        doorsWindow = linkClassObject.IsExternalLinkExist(False)
-                        If doorsWindow Then
+                        linkClassObject.Initalize(currentWorkItem, link, DoorsClassObject, errorMessage)
+                        linkExists = linkClassObject.IsExternalLinkExist(False)
+                        If linkExists Then
                             ' Times and status are reset for every DOORS link. The fields written
                             ' to each linked work item then describe only that link's run and
                             ' never carry over from the previous link.
@@ -676,8 +676,8 @@ Partial Public Class AddinManager
                             DoorsTime_Minute = 0.0
                             statusMessage = _resourceManager.GetString("FAILEDMESSAGE")
                             targetUrl = linkClassObject.GetTargetUrl()
-                            Dim getUrl As Boolean = Utils.IsDOORSUrl(targetUrl)
-                            If getUrl Then
+                            Dim isDoorsTarget As Boolean = Utils.IsDOORSUrl(targetUrl)
+                            If isDoorsTarget Then
                                 TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.PROCESSINGLINK + targetUrl)
                                 Try
                                     errorMessage = ""
@@ -686,8 +686,8 @@ Partial Public Class AddinManager
                                     ' SynchronizeLink returns 1, the DOORS-side link creation
                                     ' below is skipped, but the time and status fields are still
                                     ' written.
-                                    integerVar1 = -1
-                                    isSuccessfullySynchronize = linkClassObject.SynchronizeLink(documentService, projectCollection, errorMessage, integerVar1, witErrorMessage, statusMessage, checkStartDoorstimeSpan, checkStartTfstimeSpan)
+                                    resultCode = -1
+                                    isSuccessfullySynchronize = linkClassObject.SynchronizeLink(documentService, projectCollection, errorMessage, resultCode, witErrorMessage, statusMessage, checkStartDoorstimeSpan, checkStartTfstimeSpan)
                                     ' This server-context message from the document service is
                                     ' treated as a lost TFS connection. The menu form is closed
                                     ' and processing stops, whether or not SynchronizeLink
@@ -713,18 +713,18 @@ Partial Public Class AddinManager
                                         End If
                                         errorCount += 1
                                         If witErrorMessage.Length > 0 Or errorCount > 0 Then
-                                            witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(workItemId.Id)).Append(vbCrLf).Append(vbCrLf)
+                                            witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(currentWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                         End If
                                     Else
                                         ' The work item is read again through a new WorkItemStore.
                                         ' The URL and the DOORS link below then use the server's
                                         ' current state of the item rather than the instance
                                         ' passed in.
-                                        witID = workItemId.Id()
-                                        workItemId = Nothing
+                                        witID = currentWorkItem.Id()
+                                        currentWorkItem = Nothing
                                         workItemStore = New WorkItemStore(projectCollection)
-                                        workItemId = workItemStore.GetWorkItem(witID)
-                                        If integerVar1 = 1 Then
+                                        currentWorkItem = workItemStore.GetWorkItem(witID)
+                                        If resultCode = 1 Then
                                         Else
                                             numofTasksCreated += 1
                                             Dim seriesnumber As DOORS.DRS_SYNCH_SERIES
@@ -754,14 +754,14 @@ Partial Public Class AddinManager
                                                 ' AbsoluteUri>/<project
                                                 ' name>/_workItems#id=<id>&_a=edit. GetWorkItemUrl
                                                 ' callers build the same shape.
-                                                workItemUrl = projectCollection.Uri.AbsoluteUri + "/" + workItemId.Project.Name + "/_workItems#id=" + Convert.ToString(workItemId.Id) + "&_a=edit"
+                                                workItemUrl = projectCollection.Uri.AbsoluteUri + "/" + currentWorkItem.Project.Name + "/_workItems#id=" + Convert.ToString(currentWorkItem.Id) + "&_a=edit"
                                             Else
                                                 _menuForm.IsTFSClosed = True
                                                 _menuForm.Close()
                                             End If
                                             errorMessage = ""
                                             startTime = Now
-                                            DoorsClassObject.CreateWorkItemLink(targetUrl, workItemId, workItemUrl, DOORS.TFS2DRS, seriesnumber, errorMessage)
+                                            DoorsClassObject.CreateWorkItemLink(targetUrl, currentWorkItem, workItemUrl, DOORS.TFS2DRS, seriesnumber, errorMessage)
                                             ' Adds the duration of the DOORS-side
                                             ' CreateWorkItemLink call to the DOORS time for this
                                             ' link. startTime is read just before the call, so
@@ -785,7 +785,7 @@ Partial Public Class AddinManager
                                                 errorCount += 1
                                                 errorMessage = String.Empty
                                             Else
-                                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHLINKCOMPLETE + " " + targetUrl + " " + My.Resources.OFWITID + " " + Convert.ToString(workItemId.Id))
+                                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHLINKCOMPLETE + " " + targetUrl + " " + My.Resources.OFWITID + " " + Convert.ToString(currentWorkItem.Id))
                                                 successfulMessage &= "Link : " + targetUrl + vbCrLf
                                                 statusMessage = _resourceManager.GetString("SUCCESSFULLYSYNCHRONIZEDMESSAGE")
                                             End If
@@ -875,7 +875,7 @@ Partial Public Class AddinManager
                                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.INVALIDDOORSURL + " " + targetUrl)
                                 errorCount += 1
                                 If witErrorMessage.Length > 0 Or errorCount > 0 Then
-                                    witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(workItemId.Id) + " Because invalid url ").Append(vbCrLf).Append(vbCrLf)
+                                    witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(currentWorkItem.Id) + " Because invalid url ").Append(vbCrLf).Append(vbCrLf)
                                 End If
                             End If
                             ' DoEvents lets the Cancel click reach DoCancel while this loop runs
@@ -899,26 +899,26 @@ Partial Public Class AddinManager
                         ' When every link failed, the item is reported as not synchronized. When
                         ' only some failed, the links that did succeed are listed. Either way, one
                         ' error makes the item count once in noOfWITNotSync.
-                        If errorCount = workItemId.Links.Count Then
-                            TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                            witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                        If errorCount = currentWorkItem.Links.Count Then
+                            TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                            witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                         Else
                             If successfulMessage.Length > 0 Then
-                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title) + vbCrLf + successfulMessage)
-                                witErrorMessage.Append("Synchronization is completed for following link/s of WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(successfulMessage).Append(vbCrLf)
+                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title) + vbCrLf + successfulMessage)
+                                witErrorMessage.Append("Synchronization is completed for following link/s of WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(successfulMessage).Append(vbCrLf)
                             Else
-                                TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                                witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                                TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                                witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                             End If
                         End If
                         noOfWITNotSync += 1
                     Else
-                        synchronizedWITId &= "WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title) + vbCrLf
-                        TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
+                        synchronizedWITId &= "WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title) + vbCrLf
+                        TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
                     End If
                 Else
-                    TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                    witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                    TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                    witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                     noOfWITNotSync += 1
                 End If
             Else
@@ -1701,7 +1701,6 @@ Partial Public Class AddinManager
         Return linkCreationSucceeded
     End Function
     Public Function GetWorkItemUrl() As String
-        Dim namePositionD As Integer = 0
         Dim projectCollection As TfsTeamProjectCollection = Nothing
         Dim targetProjectUrl As String = String.Empty
 
