@@ -943,7 +943,7 @@ Partial Public Class AddinManager
         Dim isTaskCreated As Boolean = False
         Dim link As Link = Nothing
         Dim projectCollection As TfsTeamProjectCollection = Nothing
-        Dim targetProjectName As String = String.Empty
+        Dim selectionXml As String = String.Empty
         Dim documentService As DocumentService = Nothing
         Dim cTasks As Integer = 0
         Dim totalTasks As Integer = 0
@@ -969,10 +969,10 @@ Partial Public Class AddinManager
         ' is checked.
         Dim projectAdministration As String = GetProjectName()
         documentService = Nothing
-        Dim isLocked As Boolean = False
+        Dim canWrite As Boolean = False
         Dim isDeleted As Boolean = False
         Dim elementAttribute As Xml.XmlAttributeCollection = Nothing
-        Dim errorMessageLock As String = String.Empty
+        Dim rowXml As String = String.Empty
         Dim workitemurl As String = String.Empty
         Dim totalLinksCreated As Integer = 0
         ' A task count of zero or less is rejected before any TFS or DOORS call is made.
@@ -1003,7 +1003,7 @@ Partial Public Class AddinManager
                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWTASKERROR1)
                 Return False
             End If
-            targetProjectName = DoorsClassObject.GetDoorsSelection(selectedObjects, errorMessage)
+            selectionXml = DoorsClassObject.GetDoorsSelection(selectedObjects, errorMessage)
             If errorMessage.Length > 0 Then
                 If errorMessage.Equals("Could Not Connect To DOORS") Then
                     TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
@@ -1026,13 +1026,13 @@ Partial Public Class AddinManager
                 End If
             End If
 
-            ' IF targetProjectName is not null
-            If Not String.IsNullOrEmpty(targetProjectName) Then
+            ' IF selectionXml is not null
+            If Not String.IsNullOrEmpty(selectionXml) Then
                 doc = New Xml.XmlDocument
                 ' With XmlResolver set to Nothing, no external resources are fetched while the
                 ' selection XML is parsed.
                 doc.XmlResolver = Nothing
-                doc.LoadXml(targetProjectName)
+                doc.LoadXml(selectionXml)
                 root = doc.DocumentElement
                 For Each rowElement In root
                     elementAttribute = rowElement.Attributes()
@@ -1041,9 +1041,9 @@ Partial Public Class AddinManager
                         ' totalTasks. Deleted and read-only rows are listed by URL in
                         ' errorFalseString for the confirmation text.
                         isDeleted = Convert.ToBoolean(elementAttribute("IsDeleted").Value)
-                        isLocked = Convert.ToBoolean(elementAttribute("CanWrite").Value)
+                        canWrite = Convert.ToBoolean(elementAttribute("CanWrite").Value)
                     End If
-                    If Not isDeleted And isLocked Then
+                    If Not isDeleted And canWrite Then
                         totalTasks += 1
                     ElseIf isDeleted Then
                         errorFalseString += _resourceManager.GetString("CREATENEWTASKSERROR13") + Convert.ToString(elementAttribute("URL").Value) + vbCrLf
@@ -1248,7 +1248,7 @@ Partial Public Class AddinManager
             rowElement = Nothing
             dataElement = Nothing
             elementAttributes = Nothing
-            targetProjectName = String.Empty
+            selectionXml = String.Empty
         End Try
         ' Each writable, not deleted row is linked to every task in successCollection. The row is
         ' wrapped as a standalone XML document with an ISO-8859-1 prolog because CreateLink
@@ -1270,19 +1270,19 @@ Partial Public Class AddinManager
                         ' that is not a Boolean throws, and the catch below ends the whole link
                         ' pass.
                         isDeleted = elementAttribute("IsDeleted").Value
-                        isLocked = elementAttribute("CanWrite").Value
+                        canWrite = elementAttribute("CanWrite").Value
                     End If
                     ' A row without an "Object Id" entry is skipped, but objectId keeps its value
                     ' from the previous row.
                     If objectId.Length > 0 Then
                         If Not isDeleted Then
-                            If isLocked Then
+                            If canWrite Then
                                 link_url = rowElement.Attributes("URL").Value
-                                errorMessageLock = "<?xml version='1.0' encoding='ISO-8859-1'?>"
-                                errorMessageLock &= vbCrLf + rowElement.OuterXml
+                                rowXml = "<?xml version='1.0' encoding='ISO-8859-1'?>"
+                                rowXml &= vbCrLf + rowElement.OuterXml
                                 doc = New Xml.XmlDocument
                                 doc.XmlResolver = Nothing
-                                doc.LoadXml(errorMessageLock)
+                                doc.LoadXml(rowXml)
                                 For Each witDocument In successCollection
                                     menuFormWindow.ProgressStep()
                                     link = New Link
@@ -1376,7 +1376,7 @@ Partial Public Class AddinManager
                 rowElement = Nothing
                 dataElement = Nothing
                 elementAttributes = Nothing
-                errorMessageLock = String.Empty
+                rowXml = String.Empty
                 link = Nothing
             End Try
         End If
@@ -1427,7 +1427,7 @@ Partial Public Class AddinManager
         Dim documentService As DocumentService = Nothing
         Dim link_url As String = String.Empty
         Dim link_comment As String = String.Empty
-        Dim isLocked As Boolean = False
+        Dim canWrite As Boolean = False
         Dim isDeleted As Boolean = False
         Dim linkCreationSucceeded As Boolean = False  ' Boolean to determine if link had been created for all
         Dim linkClassObject As Link = Nothing
@@ -1440,11 +1440,11 @@ Partial Public Class AddinManager
         Dim errorFalseString As String = String.Empty
         Dim tempWorkItem As WorkItem = Nothing
         Dim elementAttributes As System.Xml.XmlAttributeCollection = Nothing
-        Dim doorsClassObject_Id As String = String.Empty
+        Dim selectionXml As String = String.Empty
         Dim countTask As Integer = 0
         Dim linkResult As String = String.Empty
         Dim existingLinkError As String = String.Empty
-        Dim alreadyExistLink As Integer = 0
+        Dim workItemId As Integer = 0
         Dim i As Integer
         Dim workitemurl As String = String.Empty
         Dim doc As Xml.XmlDocument = Nothing
@@ -1468,7 +1468,7 @@ Partial Public Class AddinManager
             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWTASKERROR1)
             Return False
         End If
-        doorsClassObject_Id = DoorsClassObject.GetDoorsSelection(ObjectsSelected, errorMessage)
+        selectionXml = DoorsClassObject.GetDoorsSelection(ObjectsSelected, errorMessage)
         If errorMessage.Length > 0 Then
             If errorMessage.Equals("Could Not Connect To DOORS") Then
                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
@@ -1492,7 +1492,7 @@ Partial Public Class AddinManager
         End If
         ' An empty selection string is rejected before parsing, since LoadXml throws on empty
         ' input.
-        If Not doorsClassObject_Id.Length() > 0 Or doorsClassObject_Id.Equals("", StringComparison.OrdinalIgnoreCase) Then
+        If Not selectionXml.Length() > 0 Or selectionXml.Equals("", StringComparison.OrdinalIgnoreCase) Then
             errorMessage = _resourceManager.GetString("CREATENEWLINKSERROR12")
             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKERROR2 + vbCrLf + My.Resources.CREATENEWLINKERROR3 + vbCrLf + My.Resources.CREATENEWLINKERROR4)
             Return False
@@ -1500,15 +1500,15 @@ Partial Public Class AddinManager
         Try
             doc = New Xml.XmlDocument
             doc.XmlResolver = Nothing
-            doc.LoadXml(doorsClassObject_Id)
+            doc.LoadXml(selectionXml)
             root = doc.DocumentElement
             For Each rowElement In root
                 elementAttributes = rowElement.Attributes()
                 If elementAttributes IsNot Nothing Then
                     isDeleted = Convert.ToBoolean(elementAttributes("IsDeleted").Value)
-                    isLocked = Convert.ToBoolean(elementAttributes("CanWrite").Value)
+                    canWrite = Convert.ToBoolean(elementAttributes("CanWrite").Value)
                 End If
-                If Not isDeleted And isLocked Then
+                If Not isDeleted And canWrite Then
                     totalTasks += 1
                 ElseIf isDeleted Then
                     errorFalseString += _resourceManager.GetString("CREATENEWTASKSERROR13") + Convert.ToString(elementAttributes("URL").Value) + vbCrLf
@@ -1547,35 +1547,35 @@ Partial Public Class AddinManager
             Return False
         Finally
             doc = Nothing
-            doorsClassObject_Id = String.Empty
+            selectionXml = String.Empty
         End Try
         Try
             menuFormWindow.ProgressInit("", 1, cTasks, 1)
-            Dim index2 As Integer = 0
-            For Each alreadyExistLink In workItemIdList
+            Dim linksCreated As Integer = 0
+            For Each workItemId In workItemIdList
                 ' Each work item starts a new series, so its first row is sent as FirstInSeries
                 ' and later rows as DuringSeries.
                 synchSeries = DOORS.DRS_SYNCH_SERIES.FirstInSeries
                 Try
                     ' workItemList is keyed by the work item id as text, so the keys must match
                     ' the ids in workItemIdList.
-                    tempWorkItem = workItemList.Item(alreadyExistLink.ToString)
+                    tempWorkItem = workItemList.Item(workItemId.ToString)
                     countTask = 0
                     For Each rowElement In root
                         menuFormWindow.ProgressStep()
                         elementAttributes = rowElement.Attributes()
                         If elementAttributes IsNot Nothing Then
                             isDeleted = elementAttributes("IsDeleted").Value
-                            isLocked = elementAttributes("CanWrite").Value
+                            canWrite = elementAttributes("CanWrite").Value
                         End If
                         linkCreationSucceeded = False
                         If Not isDeleted Then
-                            If isLocked Then
+                            If canWrite Then
                                 link_url = rowElement.Attributes("URL").Value
-                                doorsClassObject_Id = "<?xml version='1.0' encoding='ISO-8859-1'?>" + vbCrLf + rowElement.OuterXml
+                                selectionXml = "<?xml version='1.0' encoding='ISO-8859-1'?>" + vbCrLf + rowElement.OuterXml
                                 doc = New Xml.XmlDocument
                                 doc.XmlResolver = Nothing
-                                doc.LoadXml(doorsClassObject_Id)
+                                doc.LoadXml(selectionXml)
                                 ' An existing link with the same URL is not added to TFS again. It
                                 ' still counts as success, so the DOORS-side link is still
                                 ' written, and its URL is reported under doorsLinked.
@@ -1593,7 +1593,7 @@ Partial Public Class AddinManager
                                         _menuForm.Close()
                                         Return False
                                     End If
-                                    index2 += 1
+                                    linksCreated += 1
                                     countTask += 1
                                 Else
                                     linkCreationSucceeded = True
@@ -1640,10 +1640,10 @@ Partial Public Class AddinManager
                         Next
                         ' Example: with 5 new links counted and 2 of them on the work item being
                         ' rolled back, the cancel message reports 3.
-                        index2 = index2 - countTask
+                        linksCreated = linksCreated - countTask
                         If _menuForm.IsVisualStudioClosed Or _menuForm.IsTFSClosed Or _menuForm.IsDocumentClosed Then
                         Else
-                            MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(index2) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(linksCreated) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKCANCELED)
                         End If
                         _isCancelPressed = False
@@ -1662,7 +1662,7 @@ Partial Public Class AddinManager
                 If _isCancelPressed Then
                     If _menuForm.IsVisualStudioClosed Or _menuForm.IsTFSClosed Or _menuForm.IsDocumentClosed Then
                     Else
-                        MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(index2) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(linksCreated) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKCANCELED)
                     End If
                     _isCancelPressed = False
@@ -1675,13 +1675,13 @@ Partial Public Class AddinManager
             If doorsLinked > 0 Then
                 existingLinkError = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION1"), Convert.ToString(doorsLinked)) + vbCrLf + existingLinkError
             End If
-            If index2 > 0 And doorsLinked < 1 Then
-                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION"), Convert.ToString(index2))
+            If linksCreated > 0 And doorsLinked < 1 Then
+                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION"), Convert.ToString(linksCreated))
             Else
                 linkResult = existingLinkError
             End If
-            If index2 > 0 And doorsLinked > 0 Then
-                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION3"), Convert.ToString(index2), existingLinkError)
+            If linksCreated > 0 And doorsLinked > 0 Then
+                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION3"), Convert.ToString(linksCreated), existingLinkError)
             End If
             MessageBox.Show(linkResult, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
             If _isCancelPressed Then
@@ -1695,7 +1695,7 @@ Partial Public Class AddinManager
             doc = Nothing
             root = Nothing
             elementAttributes = Nothing
-            doorsClassObject_Id = String.Empty
+            selectionXml = String.Empty
         End Try
         ' The return value is the outcome of the last row handled, not of the whole run.
         Return linkCreationSucceeded
