@@ -196,7 +196,7 @@ Public Class DOORS
     ''' <remarks></remarks>
     Public Function GetDoorsResult(ByRef errorMessage As String) As String
         Dim result As String = String.Empty
-        Dim temp1 As String = String.Empty
+        Dim resultPrefix As String = String.Empty
         errorMessage = String.Empty
         If Connect(0, errorMessage) Then
             Try
@@ -208,8 +208,8 @@ Public Class DOORS
                 _addinManager.WriteErrorLogMessage(MethodInfo.GetCurrentMethod(), errorMessage)
             End Try
             If Len(result) >= 5 Then
-                temp1 = Left(result, 5)
-                If StrComp(temp1, "ERROR", vbTextCompare) = 0 Or StrComp(temp1, "WARNI", vbTextCompare) = 0 Or StrComp(temp1, "CONTI", vbTextCompare) = 0 Or StrComp(temp1, "CANCE", vbTextCompare) = 0 Or StrComp(temp1, "Null ", vbTextCompare) = 0 Or StrComp(temp1, "SKIPP", vbTextCompare) = 0 Then
+                resultPrefix = Left(result, 5)
+                If StrComp(resultPrefix, "ERROR", vbTextCompare) = 0 Or StrComp(resultPrefix, "WARNI", vbTextCompare) = 0 Or StrComp(resultPrefix, "CONTI", vbTextCompare) = 0 Or StrComp(resultPrefix, "CANCE", vbTextCompare) = 0 Or StrComp(resultPrefix, "Null ", vbTextCompare) = 0 Or StrComp(resultPrefix, "SKIPP", vbTextCompare) = 0 Then
                     errorMessage = result
                     result = ""
                 End If
@@ -327,14 +327,13 @@ Public Class DOORS
     ''' <param name="errorMessage"></param>
     ''' <remarks></remarks>
     Public Sub SetResult(ByVal workITemData As String, ByRef errorMessage As String)
-        Dim temp1 As String = String.Empty
-        Dim Temp2 As String = String.Empty
+        Dim escapedData As String = String.Empty
         errorMessage = String.Empty
         If Connect(0, errorMessage) Then
             Try
-                temp1 = AddEscapeCharecter(workITemData)
-                _addinManager.WriteVerbroseLogMessage(MethodInfo.GetCurrentMethod(), My.Resources.SETRESULT & temp1)
-                _doorsTypeLibrary.result = temp1
+                escapedData = AddEscapeCharecter(workITemData)
+                _addinManager.WriteVerbroseLogMessage(MethodInfo.GetCurrentMethod(), My.Resources.SETRESULT & escapedData)
+                _doorsTypeLibrary.result = escapedData
             Catch ex As Exception
                 errorMessage = "No DOORS Connection... " & "Exception: " & ex.Message
                 If TypeOf ex Is AddinException Then
@@ -354,16 +353,15 @@ Public Class DOORS
     ''' <param name="errorMessage"></param>
     ''' <remarks></remarks>
     Public Sub SetResultInBatchMode(ByVal workITemData As String, ByRef errorMessage As String)
-        Dim temp1 As String = String.Empty
-        Dim Temp2 As String = String.Empty
+        Dim escapedData As String = String.Empty
         errorMessage = String.Empty
         If _doorsProcess.HasExited Then
             Return
         End If
         Try
-            temp1 = AddEscapeCharecter(workITemData)
-            _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerService, MethodInfo.GetCurrentMethod(), My.Resources.SETRESULT & temp1)
-            _doorsTypeLibrary.result = temp1
+            escapedData = AddEscapeCharecter(workITemData)
+            _addinManager.WriteVerbroseLogMessage(TFS_Doors_Application.SchedulerService, MethodInfo.GetCurrentMethod(), My.Resources.SETRESULT & escapedData)
+            _doorsTypeLibrary.result = escapedData
         Catch ex As Exception
             errorMessage = "No DOORS Connection... " & "Exception: " & ex.Message
             If TypeOf ex Is AddinException Then
@@ -396,7 +394,7 @@ Public Class DOORS
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetRequirementInfo(ByVal URI As String, ByVal mapType As Integer, ByRef errorMessage As String) As String
-        Dim deleteObjectInfo As String = String.Empty
+        Dim requirementInfo As String = String.Empty
         Dim command As String = String.Empty
         SyncLock _lockObject
             Try
@@ -405,18 +403,18 @@ Public Class DOORS
                 command = "tfsApi_getRequirementInfo(" + """" + EscapeDxlString(URI) + """" + "," + Str(mapType) + ")"
                 CallDOORS(command, False, 0, errorMessage)
                 If errorMessage.Equals("Could Not Connect To DOORS") Then
-                    Return deleteObjectInfo
+                    Return requirementInfo
                 End If
-                deleteObjectInfo = GetDoorsResult(errorMessage)
+                requirementInfo = GetDoorsResult(errorMessage)
                 ' An empty reply is retried exactly once, and a second empty reply is returned as
                 ' it is.
-                If String.IsNullOrEmpty(deleteObjectInfo) Then
+                If String.IsNullOrEmpty(requirementInfo) Then
                     command = "tfsApi_getRequirementInfo(" + """" + EscapeDxlString(URI) + """" + "," + Str(mapType) + ")"
                     CallDOORS(command, False, 0, errorMessage)
                     If errorMessage.Equals("Could Not Connect To DOORS") Then
-                        Return deleteObjectInfo
+                        Return requirementInfo
                     End If
-                    deleteObjectInfo = GetDoorsResult(errorMessage)
+                    requirementInfo = GetDoorsResult(errorMessage)
                 End If
             Catch ex As Exception
                 errorMessage = ex.Message.ToString()
@@ -426,7 +424,7 @@ Public Class DOORS
                 End If
             End Try
         End SyncLock
-        Return deleteObjectInfo
+        Return requirementInfo
     End Function
 
     ''' <summary>
@@ -438,7 +436,7 @@ Public Class DOORS
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetRequirementInfoInBatchMode(ByVal URI As String, ByVal mapType As Integer, ByRef errorMessage As String) As String
-        Dim deleteObjectInfo As String = String.Empty
+        Dim requirementInfo As String = String.Empty
         Dim command As String = String.Empty
         SyncLock _lockObject
             Try
@@ -451,9 +449,9 @@ Public Class DOORS
                 End Try
                 ' GetDoorsResult calls Connect, which reuses the object already set here without
                 ' prompting.
-                deleteObjectInfo = GetDoorsResult(errorMessage)
+                requirementInfo = GetDoorsResult(errorMessage)
                 If errorMessage.Equals("Could Not Connect To DOORS") Then
-                    Return deleteObjectInfo
+                    Return requirementInfo
                 End If
             Catch ex As Exception
                 errorMessage = ex.Message.ToString()
@@ -463,7 +461,7 @@ Public Class DOORS
                 End If
             End Try
         End SyncLock
-        Return deleteObjectInfo
+        Return requirementInfo
     End Function
 
     ''' <summary>
@@ -579,8 +577,8 @@ Public Class DOORS
     ''' <remarks></remarks>
     Public Function IsDoorsConnected() As Boolean
         Dim result As Boolean = True
-        Dim temp1 As String = String.Empty
-        Dim command As String = "tfs_log(" + """" + temp1 + """" + ")"
+        Dim dbPassword As String = String.Empty
+        Dim command As String = "tfs_log(" + """" + dbPassword + """" + ")"
         If _doorsTypeLibrary Is Nothing Then
             Dim doorsProcess() As Process
             doorsProcess = Process.GetProcessesByName("doors")
