@@ -34,7 +34,7 @@ Public Class Connect
     ''' <param term='addInInst'>Object representing this Add-in.</param>
     ''' <seealso class='IDTExtensibility2' />
     Public Sub OnConnection(ByVal application As Object, ByVal connectMode As Extensibility.ext_ConnectMode, ByVal addInInst As Object, ByRef custom As System.Array) Implements IDTExtensibility2.OnConnection
-        Dim dte As Commands2 = Nothing
+        Dim commands As Commands2 = Nothing
         Dim toolsMenu As CommandBarControl
         Dim CommandText As String = String.Empty
         toolsMenu = Nothing
@@ -43,7 +43,7 @@ Public Class Connect
         Try
             _applicationObject = CType(application, DTE2)
             _addInInstance = CType(addInInst, AddIn)
-            dte = CType(_applicationObject.Commands, Commands2)
+            commands = CType(_applicationObject.Commands, Commands2)
             Dim allCommandBars As CommandBars = CType(_applicationObject.CommandBars, CommandBars)
             Try
                 CommandText = _resourceManager.GetString("TOOL")
@@ -59,7 +59,7 @@ Public Class Connect
             toolsPopup = CType(toolsMenu, CommandBarPopup)
             If connectMode = ext_ConnectMode.ext_cm_UISetup Then
                 Try
-                    _addinCommand = dte.AddNamedCommand2(_addInInstance, My.Resources.TFSDOORSADDIN, _resourceManager.GetString("DOORSTFSTEXT"), _resourceManager.GetString("COMMANDTOOLTIP"), False, My.Resources.Doors_TFS_Icon, Nothing, CInt(vsCommandStatus.vsCommandStatusSupported) + CInt(vsCommandStatus.vsCommandStatusEnabled), vsCommandStyle.vsCommandStylePictAndText, vsCommandControlType.vsCommandControlTypeButton)
+                    _addinCommand = commands.AddNamedCommand2(_addInInstance, My.Resources.TFSDOORSADDIN, _resourceManager.GetString("DOORSTFSTEXT"), _resourceManager.GetString("COMMANDTOOLTIP"), False, My.Resources.Doors_TFS_Icon, Nothing, CInt(vsCommandStatus.vsCommandStatusSupported) + CInt(vsCommandStatus.vsCommandStatusEnabled), vsCommandStyle.vsCommandStylePictAndText, vsCommandControlType.vsCommandControlTypeButton)
                     _addinCommand.AddControl(toolsPopup.CommandBar, 1)
                     _applicationObject.StatusBar.Text = _resourceManager.GetString("DOORSTFSLOADED")
                     GoTo OnConnectionComplete
@@ -74,7 +74,7 @@ Public Class Connect
                 End Try
                 If _addinCommand Is Nothing Then
                     Try
-                        _addinCommand = dte.AddNamedCommand2(_addInInstance, My.Resources.TFSDOORSADDIN, _resourceManager.GetString("DOORSTFSTEXT"), _resourceManager.GetString("COMMANDTOOLTIP"), False, My.Resources.Doors_TFS_Icon, Nothing, CInt(vsCommandStatus.vsCommandStatusSupported) + CInt(vsCommandStatus.vsCommandStatusEnabled), vsCommandStyle.vsCommandStylePictAndText, vsCommandControlType.vsCommandControlTypeButton)
+                        _addinCommand = commands.AddNamedCommand2(_addInInstance, My.Resources.TFSDOORSADDIN, _resourceManager.GetString("DOORSTFSTEXT"), _resourceManager.GetString("COMMANDTOOLTIP"), False, My.Resources.Doors_TFS_Icon, Nothing, CInt(vsCommandStatus.vsCommandStatusSupported) + CInt(vsCommandStatus.vsCommandStatusEnabled), vsCommandStyle.vsCommandStylePictAndText, vsCommandControlType.vsCommandControlTypeButton)
                     Catch ex As Exception
                         TracingHelper.GetInstance().WriteVerbrose(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.ONCONNECTIONERROR + ex.Message)
                         Throw New AddinException(TFS_Doors_ErrorCode.DefaultSystemException, _resourceManager.GetString("ADDINONCONNECTIONERROR"))

@@ -50,7 +50,7 @@ Public Class TracingHelper
     Private Sub ReadConfigFileData()
         Dim configFilePath As String = Nothing
         Dim doc As XmlDocument = Nothing
-        Dim nodeList As XmlNode = Nothing
+        Dim settingsNode As XmlNode = Nothing
 
         ' A missing registry value becomes an empty string, and File.Exists is false for it. In
         ' that case the path and level stay Nothing, no listener is added and every level stays
@@ -62,9 +62,9 @@ Public Class TracingHelper
             doc.Load(configFilePath)
             ' Only the first child of the root element is read. Attribute order matters: the first
             ' is the log file path and the second is the trace level.
-            nodeList = doc.DocumentElement.ChildNodes(0)
-            _logFilePath = nodeList.Attributes(0).InnerText
-            _traceLevel = nodeList.Attributes(1).InnerText
+            settingsNode = doc.DocumentElement.ChildNodes(0)
+            _logFilePath = settingsNode.Attributes(0).InnerText
+            _traceLevel = settingsNode.Attributes(1).InnerText
             doc.RemoveAll()
             doc = Nothing
 
