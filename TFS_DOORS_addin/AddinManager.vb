@@ -193,12 +193,12 @@ Partial Public Class AddinManager
         Dim serviceObject As Object
         serviceObject = Nothing
         service = Nothing
-        Dim w As Window = Nothing
+        Dim mainWindow As Window = Nothing
         Try
             ' Reading MainWindow is used only to find out whether Visual Studio has been disposed.
             ' The test compares the exception's message text, so it depends on the framework
             ' message language. Other exceptions here are ignored.
-            w = AddinObject.DTE.MainWindow
+            mainWindow = AddinObject.DTE.MainWindow
         Catch ex As Exception
             If ex.Message.Contains("Cannot access a disposed object.") Then
                 _menuForm.IsVisualStudioClosed = True
@@ -612,7 +612,7 @@ Partial Public Class AddinManager
         Dim documentService As DocumentService = Nothing
         Dim link As Microsoft.TeamFoundation.WorkItemTracking.Client.Link = Nothing
         Dim workItemDocument As IWorkItemDocument = Nothing
-        Dim workItemId As WorkItem = Nothing
+        Dim currentWorkItem As WorkItem = Nothing
         documentService = Nothing
         Dim numofTasksCreated As Integer = 0
         Dim successCollection As New Collection
@@ -637,8 +637,8 @@ Partial Public Class AddinManager
         Dim witID As Integer = 0
         Dim successfulMessage As String = String.Empty
         Dim workItemUrl As String = String.Empty
-        Dim doorsWindow As Boolean = False
-        Dim integerVar1 As Integer = 0
+        Dim linkExists As Boolean = False
+        Dim resultCode As Integer = 0
         Dim contributorSizeErrorCount As Integer = 0
 
         TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.PROCCESSINGWIT + item.Title)
@@ -656,17 +656,17 @@ Partial Public Class AddinManager
                 Throw New AddinException(TFS_Doors_ErrorCode.VisualStudioClosedException, _resourceManager.GetString("VISUALSTUDIOCLOSEDMESSAG1") + vbCrLf + _resourceManager.GetString("VISUALSTUDIOCLOSEDMESSAG2"))
             End Try
 
-            workItemId = item
+            currentWorkItem = item
             errorCount = 0
-            If Not workItemId Is Nothing Then
+            If Not currentWorkItem Is Nothing Then
                 ' A Links.Count of zero converts to False. A work item with no links is reported
                 ' as not synchronized and counted in noOfWITNotSync.
-                If workItemId.Links.Count Then
-                    For Each link In workItemId.Links
+                If currentWorkItem.Links.Count Then
+                    For Each link In currentWorkItem.Links
                         linkClassObject = New Link
-                        linkClassObject.Initalize(workItemId, link, DoorsClassObject, errorMessage)
-                        doorsWindow = linkClassObject.IsExternalLinkExist(False)
-                        If doorsWindow Then
+                        linkClassObject.Initalize(currentWorkItem, link, DoorsClassObject, errorMessage)
+                        linkExists = linkClassObject.IsExternalLinkExist(False)
+                        If linkExists Then
                             ' Times and status are reset for every DOORS link. The fields written
                             ' to each linked work item then describe only that link's run and
                             ' never carry over from the previous link.
@@ -676,8 +676,8 @@ Partial Public Class AddinManager
                             DoorsTime_Minute = 0.0
                             statusMessage = _resourceManager.GetString("FAILEDMESSAGE")
                             targetUrl = linkClassObject.GetTargetUrl()
-                            Dim getUrl As Boolean = Utils.IsDOORSUrl(targetUrl)
-                            If getUrl Then
+                            Dim isDoorsTarget As Boolean = Utils.IsDOORSUrl(targetUrl)
+                            If isDoorsTarget Then
                                 TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.PROCESSINGLINK + targetUrl)
                                 Try
                                     errorMessage = ""
@@ -686,8 +686,8 @@ Partial Public Class AddinManager
                                     ' SynchronizeLink returns 1, the DOORS-side link creation
                                     ' below is skipped, but the time and status fields are still
                                     ' written.
-                                    integerVar1 = -1
-                                    isSuccessfullySynchronize = linkClassObject.SynchronizeLink(documentService, projectCollection, errorMessage, integerVar1, witErrorMessage, statusMessage, checkStartDoorstimeSpan, checkStartTfstimeSpan)
+                                    resultCode = -1
+                                    isSuccessfullySynchronize = linkClassObject.SynchronizeLink(documentService, projectCollection, errorMessage, resultCode, witErrorMessage, statusMessage, checkStartDoorstimeSpan, checkStartTfstimeSpan)
                                     ' This server-context message from the document service is
                                     ' treated as a lost TFS connection. The menu form is closed
                                     ' and processing stops, whether or not SynchronizeLink
@@ -713,18 +713,18 @@ Partial Public Class AddinManager
                                         End If
                                         errorCount += 1
                                         If witErrorMessage.Length > 0 Or errorCount > 0 Then
-                                            witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(workItemId.Id)).Append(vbCrLf).Append(vbCrLf)
+                                            witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(currentWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                         End If
                                     Else
                                         ' The work item is read again through a new WorkItemStore.
                                         ' The URL and the DOORS link below then use the server's
                                         ' current state of the item rather than the instance
                                         ' passed in.
-                                        witID = workItemId.Id()
-                                        workItemId = Nothing
+                                        witID = currentWorkItem.Id()
+                                        currentWorkItem = Nothing
                                         workItemStore = New WorkItemStore(projectCollection)
-                                        workItemId = workItemStore.GetWorkItem(witID)
-                                        If integerVar1 = 1 Then
+                                        currentWorkItem = workItemStore.GetWorkItem(witID)
+                                        If resultCode = 1 Then
                                         Else
                                             numofTasksCreated += 1
                                             Dim seriesnumber As DOORS.DRS_SYNCH_SERIES
@@ -754,14 +754,14 @@ Partial Public Class AddinManager
                                                 ' AbsoluteUri>/<project
                                                 ' name>/_workItems#id=<id>&_a=edit. GetWorkItemUrl
                                                 ' callers build the same shape.
-                                                workItemUrl = projectCollection.Uri.AbsoluteUri + "/" + workItemId.Project.Name + "/_workItems#id=" + Convert.ToString(workItemId.Id) + "&_a=edit"
+                                                workItemUrl = projectCollection.Uri.AbsoluteUri + "/" + currentWorkItem.Project.Name + "/_workItems#id=" + Convert.ToString(currentWorkItem.Id) + "&_a=edit"
                                             Else
                                                 _menuForm.IsTFSClosed = True
                                                 _menuForm.Close()
                                             End If
                                             errorMessage = ""
                                             startTime = Now
-                                            DoorsClassObject.CreateWorkItemLink(targetUrl, workItemId, workItemUrl, 1, seriesnumber, errorMessage)
+                                            DoorsClassObject.CreateWorkItemLink(targetUrl, currentWorkItem, workItemUrl, DOORS.TFS2DRS, seriesnumber, errorMessage)
                                             ' Adds the duration of the DOORS-side
                                             ' CreateWorkItemLink call to the DOORS time for this
                                             ' link. startTime is read just before the call, so
@@ -785,7 +785,7 @@ Partial Public Class AddinManager
                                                 errorCount += 1
                                                 errorMessage = String.Empty
                                             Else
-                                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHLINKCOMPLETE + " " + targetUrl + " " + My.Resources.OFWITID + " " + Convert.ToString(workItemId.Id))
+                                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHLINKCOMPLETE + " " + targetUrl + " " + My.Resources.OFWITID + " " + Convert.ToString(currentWorkItem.Id))
                                                 successfulMessage &= "Link : " + targetUrl + vbCrLf
                                                 statusMessage = _resourceManager.GetString("SUCCESSFULLYSYNCHRONIZEDMESSAGE")
                                             End If
@@ -875,7 +875,7 @@ Partial Public Class AddinManager
                                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.INVALIDDOORSURL + " " + targetUrl)
                                 errorCount += 1
                                 If witErrorMessage.Length > 0 Or errorCount > 0 Then
-                                    witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(workItemId.Id) + " Because invalid url ").Append(vbCrLf).Append(vbCrLf)
+                                    witErrorMessage.Append("Synchronization is not completed for link : " + targetUrl + " of Workitem Id : " + Convert.ToString(currentWorkItem.Id) + " Because invalid url ").Append(vbCrLf).Append(vbCrLf)
                                 End If
                             End If
                             ' DoEvents lets the Cancel click reach DoCancel while this loop runs
@@ -899,26 +899,26 @@ Partial Public Class AddinManager
                         ' When every link failed, the item is reported as not synchronized. When
                         ' only some failed, the links that did succeed are listed. Either way, one
                         ' error makes the item count once in noOfWITNotSync.
-                        If errorCount = workItemId.Links.Count Then
-                            TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                            witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                        If errorCount = currentWorkItem.Links.Count Then
+                            TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                            witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                         Else
                             If successfulMessage.Length > 0 Then
-                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title) + vbCrLf + successfulMessage)
-                                witErrorMessage.Append("Synchronization is completed for following link/s of WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(successfulMessage).Append(vbCrLf)
+                                TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title) + vbCrLf + successfulMessage)
+                                witErrorMessage.Append("Synchronization is completed for following link/s of WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(successfulMessage).Append(vbCrLf)
                             Else
-                                TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                                witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                                TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                                witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                             End If
                         End If
                         noOfWITNotSync += 1
                     Else
-                        synchronizedWITId &= "WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title) + vbCrLf
-                        TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
+                        synchronizedWITId &= "WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title) + vbCrLf
+                        TracingHelper.GetInstance.WriteVerbrose(getcurrentmethod(), My.Resources.SYNCHCOMPLTEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
                     End If
                 Else
-                    TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(workItemId.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(workItemId.Title))
-                    witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(workItemId.Id) + "  Title : " + Convert.ToString(workItemId.Title)).Append(vbCrLf).Append(vbCrLf)
+                    TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.SYNCHNOTCOMPLETEDFORWIT + " " + Convert.ToString(currentWorkItem.Id) + " " + My.Resources.TITLE + " " + Convert.ToString(currentWorkItem.Title))
+                    witErrorMessage.Append("Synchronization is not completed for WorkItem Id : " + Convert.ToString(currentWorkItem.Id) + "  Title : " + Convert.ToString(currentWorkItem.Title)).Append(vbCrLf).Append(vbCrLf)
                     noOfWITNotSync += 1
                 End If
             Else
@@ -943,7 +943,7 @@ Partial Public Class AddinManager
         Dim isTaskCreated As Boolean = False
         Dim link As Link = Nothing
         Dim projectCollection As TfsTeamProjectCollection = Nothing
-        Dim targetProjectName As String = String.Empty
+        Dim selectionXml As String = String.Empty
         Dim documentService As DocumentService = Nothing
         Dim cTasks As Integer = 0
         Dim totalTasks As Integer = 0
@@ -969,10 +969,10 @@ Partial Public Class AddinManager
         ' is checked.
         Dim projectAdministration As String = GetProjectName()
         documentService = Nothing
-        Dim isLocked As Boolean = False
+        Dim canWrite As Boolean = False
         Dim isDeleted As Boolean = False
         Dim elementAttribute As Xml.XmlAttributeCollection = Nothing
-        Dim errorMessageLock As String = String.Empty
+        Dim rowXml As String = String.Empty
         Dim workitemurl As String = String.Empty
         Dim totalLinksCreated As Integer = 0
         ' A task count of zero or less is rejected before any TFS or DOORS call is made.
@@ -1003,7 +1003,7 @@ Partial Public Class AddinManager
                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWTASKERROR1)
                 Return False
             End If
-            targetProjectName = DoorsClassObject.GetDoorsSelection(selectedObjects, errorMessage)
+            selectionXml = DoorsClassObject.GetDoorsSelection(selectedObjects, errorMessage)
             If errorMessage.Length > 0 Then
                 If errorMessage.Equals("Could Not Connect To DOORS") Then
                     TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
@@ -1026,13 +1026,13 @@ Partial Public Class AddinManager
                 End If
             End If
 
-            ' IF targetProjectName is not null
-            If Not String.IsNullOrEmpty(targetProjectName) Then
+            ' IF selectionXml is not null
+            If Not String.IsNullOrEmpty(selectionXml) Then
                 doc = New Xml.XmlDocument
                 ' With XmlResolver set to Nothing, no external resources are fetched while the
                 ' selection XML is parsed.
                 doc.XmlResolver = Nothing
-                doc.LoadXml(targetProjectName)
+                doc.LoadXml(selectionXml)
                 root = doc.DocumentElement
                 For Each rowElement In root
                     elementAttribute = rowElement.Attributes()
@@ -1041,9 +1041,9 @@ Partial Public Class AddinManager
                         ' totalTasks. Deleted and read-only rows are listed by URL in
                         ' errorFalseString for the confirmation text.
                         isDeleted = Convert.ToBoolean(elementAttribute("IsDeleted").Value)
-                        isLocked = Convert.ToBoolean(elementAttribute("CanWrite").Value)
+                        canWrite = Convert.ToBoolean(elementAttribute("CanWrite").Value)
                     End If
-                    If Not isDeleted And isLocked Then
+                    If Not isDeleted And canWrite Then
                         totalTasks += 1
                     ElseIf isDeleted Then
                         errorFalseString += _resourceManager.GetString("CREATENEWTASKSERROR13") + Convert.ToString(elementAttribute("URL").Value) + vbCrLf
@@ -1248,7 +1248,7 @@ Partial Public Class AddinManager
             rowElement = Nothing
             dataElement = Nothing
             elementAttributes = Nothing
-            targetProjectName = String.Empty
+            selectionXml = String.Empty
         End Try
         ' Each writable, not deleted row is linked to every task in successCollection. The row is
         ' wrapped as a standalone XML document with an ISO-8859-1 prolog because CreateLink
@@ -1270,19 +1270,19 @@ Partial Public Class AddinManager
                         ' that is not a Boolean throws, and the catch below ends the whole link
                         ' pass.
                         isDeleted = elementAttribute("IsDeleted").Value
-                        isLocked = elementAttribute("CanWrite").Value
+                        canWrite = elementAttribute("CanWrite").Value
                     End If
                     ' A row without an "Object Id" entry is skipped, but objectId keeps its value
                     ' from the previous row.
                     If objectId.Length > 0 Then
                         If Not isDeleted Then
-                            If isLocked Then
+                            If canWrite Then
                                 link_url = rowElement.Attributes("URL").Value
-                                errorMessageLock = "<?xml version='1.0' encoding='ISO-8859-1'?>"
-                                errorMessageLock &= vbCrLf + rowElement.OuterXml
+                                rowXml = "<?xml version='1.0' encoding='ISO-8859-1'?>"
+                                rowXml &= vbCrLf + rowElement.OuterXml
                                 doc = New Xml.XmlDocument
                                 doc.XmlResolver = Nothing
-                                doc.LoadXml(errorMessageLock)
+                                doc.LoadXml(rowXml)
                                 For Each witDocument In successCollection
                                     menuFormWindow.ProgressStep()
                                     link = New Link
@@ -1322,7 +1322,7 @@ Partial Public Class AddinManager
                                         ' again for every link, so a lost connection can throw
                                         ' here in the middle of the loop.
                                         workitemurl = GetWorkItemUrl() + "/" + witDocument.Item.Project.Name + "/" + "_workItems" + "#id=" + Convert.ToString(witDocument.Item.Id) + "&_a=edit"
-                                        DoorsClassObject.CreateWorkItemLink(link_url, witDocument.Item, workitemurl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
+                                        DoorsClassObject.CreateWorkItemLink(link_url, witDocument.Item, workitemurl, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
                                         If errorMessage.Length() > 0 Then
                                             TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
                                             If errorMessage.Equals("Could Not Connect To DOORS") Then
@@ -1376,7 +1376,7 @@ Partial Public Class AddinManager
                 rowElement = Nothing
                 dataElement = Nothing
                 elementAttributes = Nothing
-                errorMessageLock = String.Empty
+                rowXml = String.Empty
                 link = Nothing
             End Try
         End If
@@ -1427,7 +1427,7 @@ Partial Public Class AddinManager
         Dim documentService As DocumentService = Nothing
         Dim link_url As String = String.Empty
         Dim link_comment As String = String.Empty
-        Dim isLocked As Boolean = False
+        Dim canWrite As Boolean = False
         Dim isDeleted As Boolean = False
         Dim linkCreationSucceeded As Boolean = False  ' Boolean to determine if link had been created for all
         Dim linkClassObject As Link = Nothing
@@ -1440,11 +1440,11 @@ Partial Public Class AddinManager
         Dim errorFalseString As String = String.Empty
         Dim tempWorkItem As WorkItem = Nothing
         Dim elementAttributes As System.Xml.XmlAttributeCollection = Nothing
-        Dim doorsClassObject_Id As String = String.Empty
+        Dim selectionXml As String = String.Empty
         Dim countTask As Integer = 0
         Dim linkResult As String = String.Empty
         Dim existingLinkError As String = String.Empty
-        Dim alreadyExistLink As Integer = 0
+        Dim workItemId As Integer = 0
         Dim i As Integer
         Dim workitemurl As String = String.Empty
         Dim doc As Xml.XmlDocument = Nothing
@@ -1468,7 +1468,7 @@ Partial Public Class AddinManager
             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWTASKERROR1)
             Return False
         End If
-        doorsClassObject_Id = DoorsClassObject.GetDoorsSelection(ObjectsSelected, errorMessage)
+        selectionXml = DoorsClassObject.GetDoorsSelection(ObjectsSelected, errorMessage)
         If errorMessage.Length > 0 Then
             If errorMessage.Equals("Could Not Connect To DOORS") Then
                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
@@ -1492,7 +1492,7 @@ Partial Public Class AddinManager
         End If
         ' An empty selection string is rejected before parsing, since LoadXml throws on empty
         ' input.
-        If Not doorsClassObject_Id.Length() > 0 Or doorsClassObject_Id.Equals("", StringComparison.OrdinalIgnoreCase) Then
+        If Not selectionXml.Length() > 0 Or selectionXml.Equals("", StringComparison.OrdinalIgnoreCase) Then
             errorMessage = _resourceManager.GetString("CREATENEWLINKSERROR12")
             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKERROR2 + vbCrLf + My.Resources.CREATENEWLINKERROR3 + vbCrLf + My.Resources.CREATENEWLINKERROR4)
             Return False
@@ -1500,15 +1500,15 @@ Partial Public Class AddinManager
         Try
             doc = New Xml.XmlDocument
             doc.XmlResolver = Nothing
-            doc.LoadXml(doorsClassObject_Id)
+            doc.LoadXml(selectionXml)
             root = doc.DocumentElement
             For Each rowElement In root
                 elementAttributes = rowElement.Attributes()
                 If elementAttributes IsNot Nothing Then
                     isDeleted = Convert.ToBoolean(elementAttributes("IsDeleted").Value)
-                    isLocked = Convert.ToBoolean(elementAttributes("CanWrite").Value)
+                    canWrite = Convert.ToBoolean(elementAttributes("CanWrite").Value)
                 End If
-                If Not isDeleted And isLocked Then
+                If Not isDeleted And canWrite Then
                     totalTasks += 1
                 ElseIf isDeleted Then
                     errorFalseString += _resourceManager.GetString("CREATENEWTASKSERROR13") + Convert.ToString(elementAttributes("URL").Value) + vbCrLf
@@ -1547,35 +1547,35 @@ Partial Public Class AddinManager
             Return False
         Finally
             doc = Nothing
-            doorsClassObject_Id = String.Empty
+            selectionXml = String.Empty
         End Try
         Try
             menuFormWindow.ProgressInit("", 1, cTasks, 1)
-            Dim index2 As Integer = 0
-            For Each alreadyExistLink In workItemIdList
+            Dim linksCreated As Integer = 0
+            For Each workItemId In workItemIdList
                 ' Each work item starts a new series, so its first row is sent as FirstInSeries
                 ' and later rows as DuringSeries.
                 synchSeries = DOORS.DRS_SYNCH_SERIES.FirstInSeries
                 Try
                     ' workItemList is keyed by the work item id as text, so the keys must match
                     ' the ids in workItemIdList.
-                    tempWorkItem = workItemList.Item(alreadyExistLink.ToString)
+                    tempWorkItem = workItemList.Item(workItemId.ToString)
                     countTask = 0
                     For Each rowElement In root
                         menuFormWindow.ProgressStep()
                         elementAttributes = rowElement.Attributes()
                         If elementAttributes IsNot Nothing Then
                             isDeleted = elementAttributes("IsDeleted").Value
-                            isLocked = elementAttributes("CanWrite").Value
+                            canWrite = elementAttributes("CanWrite").Value
                         End If
                         linkCreationSucceeded = False
                         If Not isDeleted Then
-                            If isLocked Then
+                            If canWrite Then
                                 link_url = rowElement.Attributes("URL").Value
-                                doorsClassObject_Id = "<?xml version='1.0' encoding='ISO-8859-1'?>" + vbCrLf + rowElement.OuterXml
+                                selectionXml = "<?xml version='1.0' encoding='ISO-8859-1'?>" + vbCrLf + rowElement.OuterXml
                                 doc = New Xml.XmlDocument
                                 doc.XmlResolver = Nothing
-                                doc.LoadXml(doorsClassObject_Id)
+                                doc.LoadXml(selectionXml)
                                 ' An existing link with the same URL is not added to TFS again. It
                                 ' still counts as success, so the DOORS-side link is still
                                 ' written, and its URL is reported under doorsLinked.
@@ -1593,7 +1593,7 @@ Partial Public Class AddinManager
                                         _menuForm.Close()
                                         Return False
                                     End If
-                                    index2 += 1
+                                    linksCreated += 1
                                     countTask += 1
                                 Else
                                     linkCreationSucceeded = True
@@ -1606,7 +1606,7 @@ Partial Public Class AddinManager
 
                         If linkCreationSucceeded Then
                             workitemurl = GetWorkItemUrl() + "/" + tempWorkItem.Project.Name + "/" + "_workItems" + "#id=" + Convert.ToString(tempWorkItem.Id) + "&_a=edit"
-                            DoorsClassObject.CreateWorkItemLink(link_url, tempWorkItem, workitemurl, 1, synchSeries, errorMessage)
+                            DoorsClassObject.CreateWorkItemLink(link_url, tempWorkItem, workitemurl, DOORS.TFS2DRS, synchSeries, errorMessage)
                             If errorMessage.Length > 0 Then
                                 TracingHelper.GetInstance.WriteError(getcurrentmethod(), errorMessage)
                                 If errorMessage.Equals("Could Not Connect To DOORS") Then
@@ -1640,10 +1640,10 @@ Partial Public Class AddinManager
                         Next
                         ' Example: with 5 new links counted and 2 of them on the work item being
                         ' rolled back, the cancel message reports 3.
-                        index2 = index2 - countTask
+                        linksCreated = linksCreated - countTask
                         If _menuForm.IsVisualStudioClosed Or _menuForm.IsTFSClosed Or _menuForm.IsDocumentClosed Then
                         Else
-                            MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(index2) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(linksCreated) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKCANCELED)
                         End If
                         _isCancelPressed = False
@@ -1662,7 +1662,7 @@ Partial Public Class AddinManager
                 If _isCancelPressed Then
                     If _menuForm.IsVisualStudioClosed Or _menuForm.IsTFSClosed Or _menuForm.IsDocumentClosed Then
                     Else
-                        MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(index2) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(_resourceManager.GetString("CANCELLEDCREATELINK") + vbCrLf + Convert.ToString(linksCreated) + " " + _resourceManager.GetString("CANCELLEDCREATETASK2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         TracingHelper.GetInstance.WriteError(getcurrentmethod(), My.Resources.CREATENEWLINKCANCELED)
                     End If
                     _isCancelPressed = False
@@ -1675,13 +1675,13 @@ Partial Public Class AddinManager
             If doorsLinked > 0 Then
                 existingLinkError = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION1"), Convert.ToString(doorsLinked)) + vbCrLf + existingLinkError
             End If
-            If index2 > 0 And doorsLinked < 1 Then
-                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION"), Convert.ToString(index2))
+            If linksCreated > 0 And doorsLinked < 1 Then
+                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION"), Convert.ToString(linksCreated))
             Else
                 linkResult = existingLinkError
             End If
-            If index2 > 0 And doorsLinked > 0 Then
-                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION3"), Convert.ToString(index2), existingLinkError)
+            If linksCreated > 0 And doorsLinked > 0 Then
+                linkResult = String.Format(_resourceManager.GetString("CREATENEWLINKSINFORMATION3"), Convert.ToString(linksCreated), existingLinkError)
             End If
             MessageBox.Show(linkResult, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
             If _isCancelPressed Then
@@ -1695,13 +1695,12 @@ Partial Public Class AddinManager
             doc = Nothing
             root = Nothing
             elementAttributes = Nothing
-            doorsClassObject_Id = String.Empty
+            selectionXml = String.Empty
         End Try
         ' The return value is the outcome of the last row handled, not of the whole run.
         Return linkCreationSucceeded
     End Function
     Public Function GetWorkItemUrl() As String
-        Dim namePositionD As Integer = 0
         Dim projectCollection As TfsTeamProjectCollection = Nothing
         Dim targetProjectUrl As String = String.Empty
 

@@ -58,12 +58,10 @@ Public Class TabManager
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New()
-        Dim doors As DOORS = Nothing
         ' A TabManager cannot exist without its DOORS object. A failure here is logged and
         ' rethrown as a DXL error.
         Try
-            doors = New DOORS
-            _doors = doors
+            _doors = New DOORS
         Catch ex As Exception
             _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.OBJECTCREATIONERROR)
             Throw New AddinException(TFS_Doors_ErrorCode.DXLException, _addinManager.GetString("DOORSOBJECTERROR"))
@@ -94,7 +92,7 @@ Public Class TabManager
         ' The service also raises this event for documents that are not work item tracking
         ' documents; those are ignored.
         If TypeOf eventArgs.Document Is IWorkItemTrackingDocument Then
-            document = DirectCast(eventArgs.Document, IWorkItemTrackingDocument)
+            document = eventArgs.Document
             _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.SELECTIONCHANGED1 & " " & document.CanonicalId)
             DocumentAdded(document)
         End If
@@ -206,7 +204,7 @@ Public Class TabManager
         Dim version As Integer = 0
         Dim doorsLink As Link = Nothing
         Dim errorMessage As String = String.Empty
-        Dim error2Message As StringBuilder = New StringBuilder()
+        Dim synchronizationErrors As StringBuilder = New StringBuilder()
         Dim attachementPath As String = String.Empty
         Dim documentService As DocumentService
         Dim teamProjectCollection As TfsTeamProjectCollection = Nothing
@@ -216,7 +214,6 @@ Public Class TabManager
         Dim tfsSynchTime As Double = 0
         Dim doorsSynchTime As Double = 0
         Dim totalTime As Double = 0
-        Dim householdLink As Boolean
         Dim workItemStore As WorkItemStore
         Dim workItemNumber As String = String.Empty
         Dim workItemDOORS As WorkItem = Nothing
@@ -225,10 +222,10 @@ Public Class TabManager
         ' resultMessage is not reset per link. When a link takes the code-1 path, the status
         ' written is whatever value was last set.
         Dim resultMessage As String = _addinManager.GetString("FAILEDMESSAGE")
-        Dim timeHasBeenSpent As Date
+        Dim startTime As Date
 
 
-        Dim timeSpentAtDoors, timeSpentAtTFS, totalTimeSpent As TimeSpan
+        Dim timeSpentAtDoors, timeSpentAtTFS As TimeSpan
         Dim rowCount As Integer = 0
         Try
             documentService = GetDocumentService()
@@ -290,7 +287,7 @@ Public Class TabManager
                         If Utils.IsDOORSUrl(linkUrl) Then
                             Try
 
-                                result = doorsLink.SynchronizeLink(documentService, teamProjectCollection, errorMessage, resultCode, error2Message, resultMessage, timeSpentAtDoors, timeSpentAtTFS)
+                                result = doorsLink.SynchronizeLink(documentService, teamProjectCollection, errorMessage, resultCode, synchronizationErrors, resultMessage, timeSpentAtDoors, timeSpentAtTFS)
 
                                 If Not result Then
 
@@ -307,8 +304,8 @@ Public Class TabManager
                                     ' rowCount counts only DOORS links whose synchronization
                                     ' returned False. Non-DOORS links are not counted.
                                     rowCount = rowCount + 1
-                                    If error2Message.Length > 0 Or rowCount > 0 Then
-                                        error2Message.Append("Synchronization is not completed for link : " & url & " of Workitem Id : " & Convert.ToString(workItem.Id)).Append(vbCrLf).Append(vbCrLf)
+                                    If synchronizationErrors.Length > 0 Or rowCount > 0 Then
+                                        synchronizationErrors.Append("Synchronization is not completed for link : " & url & " of Workitem Id : " & Convert.ToString(workItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                     End If
                                 End If
                             Catch ex As AddinException
@@ -351,12 +348,12 @@ Public Class TabManager
                             End If
                             workItemUrl = GetWorkItemUrl(workItem) & "/" & workItem.Project.Name + "/_workItems#id=" & _
                                                    Convert.ToString(workItem.Id) & "&_a=edit"
-                            timeHasBeenSpent = Now
-                            DoorsClass.CreateWorkItemLink(url, workItem, workItemUrl, 1, series, errorMessage)
+                            startTime = Now
+                            DoorsClass.CreateWorkItemLink(url, workItem, workItemUrl, DOORS.TFS2DRS, series, errorMessage)
                             ' Adds the duration of the DOORS write to whatever DOORS time the
                             ' link call already reported for this link.
-                            timeSpentAtDoors = timeSpentAtDoors.Add(Now.Subtract(timeHasBeenSpent))
-                            timeHasBeenSpent = Nothing
+                            timeSpentAtDoors = timeSpentAtDoors.Add(Now.Subtract(startTime))
+                            startTime = Nothing
                             If errorMessage.Length > 0 Then
                                 resultMessage = _addinManager.GetString("FAILEDMESSAGE")
                                 If errorMessage.Equals("Could Not Connect To DOORS") Then
@@ -398,8 +395,8 @@ Public Class TabManager
                         ' Convert.ToInt32 throw, and the catch below turns that into
                         ' SYNCHRONIZEWORKITEMERROR4.
                         workItemNumber = externalLink.Comment
-                        Dim tempNumber As Integer = workItemNumber.LastIndexOf("/"c)
-                        workItemNumber = workItemNumber.Substring(tempNumber + 1, workItemNumber.Length - tempNumber - 1)
+                        Dim slashIndex As Integer = workItemNumber.LastIndexOf("/"c)
+                        workItemNumber = workItemNumber.Substring(slashIndex + 1, workItemNumber.Length - slashIndex - 1)
                         workItemID = Convert.ToInt32(workItemNumber)
                         If Not teamProjectCollection Is Nothing Then
 
@@ -459,7 +456,7 @@ Public Class TabManager
             ' failed. A run where some links succeeded, or where some links are not DOORS
             ' links, reports completion.
             If inWorkItem.Links.Count = rowCount Then
-                TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod(), System.Convert.ToString(error2Message))
+                TracingHelper.GetInstance().WriteError(System.Reflection.MethodBase.GetCurrentMethod(), System.Convert.ToString(synchronizationErrors))
                 MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE7"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 MessageBox.Show(_addinManager.GetString("SYNCHRONIZECOMPLETED"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -590,7 +587,6 @@ Public Class TabManager
         Dim tempError As String = Nothing
         Dim requestType As Integer
         Dim supression As Boolean = False
-        Dim url As String
         Dim uri As String = String.Empty
 
 
@@ -872,11 +868,11 @@ Public Class TabManager
         Dim errorMessage As String = String.Empty
         Dim source As StringBuilder = New StringBuilder()
         If _activeDocument Is Nothing Then Throw New AddinException(TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
-        Dim teamProjectCollection As TfsTeamProjectCollection = CType(CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection, TfsTeamProjectCollection)
+        Dim teamProjectCollection As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
         Dim newItem As IWorkItemDocument = Nothing
         Dim result As Boolean = False
         Dim count As Integer = 0
-        Dim error1Message As String = String.Empty
+        Dim copyErrorMessage As String = String.Empty
         Dim resultMessage As DialogResult = DialogResult.None
         _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.COPYWIT)
         Try
@@ -884,27 +880,27 @@ Public Class TabManager
                 ' The copy is created in the project of the tracked results document, with the
                 ' same type as the current work item. Field names therefore match in
                 ' FillRequieredWorkItemValues.
-                newItem = GetDocumentService.CreateWorkItem(teamProjectCollection, CType(_activeDocument, IWorkItemTrackingDocument).TeamProject,
+                newItem = GetDocumentService.CreateWorkItem(teamProjectCollection, _activeDocument.TeamProject,
                                                             _workItem.Type.Name, Me)
                 If Not newItem.IsLoaded Then
                     newItem.Load()
                 End If
                 newItem.Item.Title = _workItem.Title
                 source.Append("Title" & vbCrLf)
-                result = CopyDoorsLinksToWorkItem(newItem.Item, _workItem, error1Message, count)
+                result = CopyDoorsLinksToWorkItem(newItem.Item, _workItem, copyErrorMessage, count)
                 ' This exact text is set by CopyDoorsLinksToWorkItem when the user declines
                 ' copying. The new item is then left unsaved, and the Finally block still
                 ' releases it.
-                If error1Message.Equals("No Links Copied.") Then
-                    error1Message = _addinManager.GetString("COPYDOORSLINKTOWORKITEMERROR1")
+                If copyErrorMessage.Equals("No Links Copied.") Then
+                    copyErrorMessage = _addinManager.GetString("COPYDOORSLINKTOWORKITEMERROR1")
                     Exit Sub
                 End If
                 ' False here means no DOORS link was created, so the user decides whether the
                 ' new item is saved anyway.
                 If result = False Then
-                    Dim resu As DialogResult = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If resu.Equals(Windows.Forms.DialogResult.No) Then
-                        error1Message = _addinManager.GetString("COPYWORKITEMERROR1")
+                    Dim saveAnswer As DialogResult = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If saveAnswer.Equals(Windows.Forms.DialogResult.No) Then
+                        copyErrorMessage = _addinManager.GetString("COPYWORKITEMERROR1")
                         Return
                     End If
                 End If
@@ -1045,7 +1041,7 @@ Public Class TabManager
                         End Try
                         workItemUrl = GetWorkItemUrl(destinationWorkItem) & "/" & destinationWorkItem.Project.Name + "/_workItems#id=" & _
                                                       Convert.ToString(destinationWorkItem.Id) & "&_a=edit"
-                        If DoorsClass.CreateWorkItemLink(url, destinationWorkItem, workItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage) Then
+                        If DoorsClass.CreateWorkItemLink(url, destinationWorkItem, workItemUrl, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage) Then
                             result = True
                             ' count includes only links where the DOORS-side write succeeded.
                             count += 1
