@@ -297,31 +297,29 @@ Partial Public Class DOORSTFS_MenuForm
                 ' Checking whether scheduler configuration exists
                 If schedulerList.Count = 0 Then
                     Dim element As XmlElement
-                    Dim tfsElement As XmlElement
+                    Dim doorsElement As XmlElement
                     element = schedulerXmlDoc.CreateElement("schedulerconfiguration")
 
                     ' Creating element for Doors settings
-                    tfsElement = schedulerXmlDoc.CreateElement("DOORS")
-                    ' tfsElement holds the DOORS settings here, and doorsElement below holds the
-                    ' TFS settings.
-                    tfsElement.SetAttribute("DataBaseLocation", _doorsDatabase)
-                    tfsElement.SetAttribute("UserName", _doorsUser)
-                    tfsElement.SetAttribute("Password", crypt.Encrypt(_doorsUserpassword))
+                    doorsElement = schedulerXmlDoc.CreateElement("DOORS")
+                    doorsElement.SetAttribute("DataBaseLocation", _doorsDatabase)
+                    doorsElement.SetAttribute("UserName", _doorsUser)
+                    doorsElement.SetAttribute("Password", crypt.Encrypt(_doorsUserpassword))
 
                     ' Creating element for TFS settings
-                    Dim doorsElement As XmlElement
-                    doorsElement = schedulerXmlDoc.CreateElement("TFS")
-                    doorsElement.SetAttribute("TFSUrl", _tfsServer)
-                    doorsElement.SetAttribute("DomainName", _tfsDomain)
-                    doorsElement.SetAttribute("UserName", _tfsUser)
-                    doorsElement.SetAttribute("Password", crypt.Encrypt(_tfsUserpassword))
+                    Dim tfsElement As XmlElement
+                    tfsElement = schedulerXmlDoc.CreateElement("TFS")
+                    tfsElement.SetAttribute("TFSUrl", _tfsServer)
+                    tfsElement.SetAttribute("DomainName", _tfsDomain)
+                    tfsElement.SetAttribute("UserName", _tfsUser)
+                    tfsElement.SetAttribute("Password", crypt.Encrypt(_tfsUserpassword))
 
                     ' Append order defines the file format: DOORS first at ChildNodes(0), TFS
                     ' second at ChildNodes(1). The update branch below and
                     ' InitializeConfigureSchedulerTab both read the elements by these positions,
                     ' so changing the order breaks both.
-                    element.AppendChild(tfsElement)
                     element.AppendChild(doorsElement)
+                    element.AppendChild(tfsElement)
                     ' The new element goes under the document root of the loaded file.
                     schedulerXmlDoc.DocumentElement.AppendChild(element)
                 Else
