@@ -16,7 +16,7 @@ Partial Public Class DOORSTFS_MenuForm
     Private _itemSelection As Int32 = 0
     Private _itemDirection As Int32 = 0
     Private _itemNumber As Int32 = 0
-    Private _selectedWorkItem As Int32 = 0
+    Private _selectedWorkItemCount As Int32 = 0
     Private _isTFSTacLocalized As Boolean = False
     Private _isCreateLinkTabLocalized As Boolean = False
     Private _isCreateTaskTabLocalized As Boolean = False

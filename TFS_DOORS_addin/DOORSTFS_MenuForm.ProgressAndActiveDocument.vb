@@ -193,16 +193,16 @@ Partial Public Class DOORSTFS_MenuForm
                 End If
 
                 TFSTab_TotalWorkItems.Text = Convert.ToString(resultsDocument.WorkItems.Count)
-                _selectedWorkItem = resultsDocument.SelectedItemIds.Length
+                _selectedWorkItemCount = resultsDocument.SelectedItemIds.Length
                 Try
 
-                    ' In current-item mode the display shows 1, while _selectedWorkItem still
+                    ' In current-item mode the display shows 1, while _selectedWorkItemCount still
                     ' holds the full selection count.
                     If (TFSTab_SynchCurrentWorkItem.Checked) Then
                         'the current selected work item
                         TFSTab_SelectedWorkitems.Text = "1"
                     Else
-                        TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItem)
+                        TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItemCount)
                     End If
 
                 Catch ex As Exception

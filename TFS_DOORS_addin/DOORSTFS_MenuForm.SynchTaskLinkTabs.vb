@@ -309,12 +309,12 @@ Partial Public Class DOORSTFS_MenuForm
             _itemSelection = CType(radioButton.Tag, Integer)
             'setting workitem count as per checked radio button value
             If (_itemSelection = 3) Then
-                ' "All" copies the total count label; "Selected" shows _selectedWorkItem.
+                ' "All" copies the total count label; "Selected" shows _selectedWorkItemCount.
                 TFSTab_SelectedWorkitems.Text = TFSTab_TotalWorkItems.Text
             ElseIf (_itemSelection = 1) Then
                 TFSTab_SelectedWorkitems.Text = "1"
             ElseIf (_itemSelection = 2) Then
-                TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItem)
+                TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItemCount)
             End If
 
         End If
