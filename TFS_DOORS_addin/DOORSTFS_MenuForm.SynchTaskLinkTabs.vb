@@ -23,7 +23,7 @@ Partial Public Class DOORSTFS_MenuForm
         Dim resultsDoc As IResultsDocument = Nothing
         Dim synchErrorMessage As StringBuilder = New StringBuilder()
         Dim failureCount As Integer = 0
-        Dim gwi As String = String.Empty
+        Dim synchronizedWorkItems As String = String.Empty
         Dim errorWorkItemMessage As String = String.Empty
         Dim workitemIDCollection As Collection = New Collection()
         Try
@@ -71,7 +71,7 @@ Partial Public Class DOORSTFS_MenuForm
                     ' Any exception from a single item is reported as a closed development
                     ' environment; only AddinException is caught further out, so this conversion
                     ' is what reaches RaiseException.
-                    _addinManager.SynchronizeWorkItem(workItem, isSynchronizeInitiated, errorMessage, synchErrorMessage, failureCount, gwi)
+                    _addinManager.SynchronizeWorkItem(workItem, isSynchronizeInitiated, errorMessage, synchErrorMessage, failureCount, synchronizedWorkItems)
                 Catch ex As Exception
                     TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.VSCLOSED)
                     Throw New AddinException((TFS_DOORS_addin.TFS_Doors_ErrorCode.VisualStudioClosedException), _addinManager.GetString("VISUALSTUDIOCLOSEDMESSAG1") + vbNewLine + _addinManager.GetString("VISUALSTUDIOCLOSEDMESSAG2"))
@@ -143,11 +143,11 @@ Partial Public Class DOORSTFS_MenuForm
                             ' failureCount is reused as the success count for the message, e.g. 5
                             ' items with 2 failures gives 5 - 2 = 3 shown as "3 of 5".
                             failureCount = workItemIdList.Count - failureCount
-                            TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), Convert.ToString(synchErrorMessage) + vbNewLine + " " + My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi)
+                            TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), Convert.ToString(synchErrorMessage) + vbNewLine + " " + My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems)
                             MessageBox.Show(String.Format(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE8"), Convert.ToString(failureCount), Convert.ToString(workItemIdList.Count)), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                     Else
-                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi + vbNewLine)
+                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems + vbNewLine)
                         MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE11"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End If
@@ -155,7 +155,7 @@ Partial Public Class DOORSTFS_MenuForm
                 ' all.
                 If (workItemIdList.Count = 1) Then
                     If (synchErrorMessage.Length = 0) Then
-                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi + vbNewLine)
+                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems + vbNewLine)
                         MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE11"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         errorWorkItemMessage = Convert.ToString(synchErrorMessage)
