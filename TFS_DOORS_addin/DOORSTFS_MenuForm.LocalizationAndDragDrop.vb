@@ -487,7 +487,7 @@ Partial Public Class DOORSTFS_MenuForm
             Dim workItem As WorkItem = Nothing
             Dim resultMessage As String = String.Empty
             Dim isWITLinkCreated As Boolean = False
-            Dim documentName As String = String.Empty
+            Dim linkInformation As String = String.Empty
             Dim successfulDOORSId As String = String.Empty
             Dim viewDOORSItem As String = String.Empty
             Dim failedDOORSId As String = String.Empty
@@ -570,14 +570,14 @@ Partial Public Class DOORSTFS_MenuForm
                 ' Link information is fetched once and reused for every dropped item.
                 Try
                     'Get link information
-                    documentName = _addinManager.GetLinkInformation()
+                    linkInformation = _addinManager.GetLinkInformation()
 
                     For Each workItem In selectedWorkItems
 
                         ' Each item is linked on the work item side first and then in DOORS. On
                         ' success errorDescription is reset, so the later length check reflects
                         ' only the DOORS call.
-                        If _addinManager.CreateWitLinkAfterDragDrop(workItem, resultMessage, True, errorDescription, documentName) Then
+                        If _addinManager.CreateWitLinkAfterDragDrop(workItem, resultMessage, True, errorDescription, linkInformation) Then
                             'Work Item processing was successful
                             errorDescription = String.Empty
 
