@@ -102,14 +102,14 @@ Partial Public Class DOORSTFS_MenuForm
     ''' <remarks></remarks>
     Private Sub DOORSTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DOORSTest.Click
         Cursor.Current = Cursors.WaitCursor
-        Dim accessAdapter As String = String.Empty
+        Dim testResult As String = String.Empty
         Dim doorsServer As DOORS = New DOORS
 
         ' Testing the database
-        accessAdapter = doorsServer.TestDOORS(DOORSDatabaseLocation.Text, DOORSUserName.Text, DOORSPassword.Text)
+        testResult = doorsServer.TestDOORS(DOORSDatabaseLocation.Text, DOORSUserName.Text, DOORSPassword.Text)
         ' TestDOORS reports through a string. "True" means success, "False" means failure, and
         ' anything else is error text from the DOORS side, matched below by substring.
-        If accessAdapter = "True" Then
+        If testResult = "True" Then
 
             ' Stopping DBU instance
             doorsServer.StopDoors()
@@ -117,25 +117,25 @@ Partial Public Class DOORSTFS_MenuForm
             _isDOORSTested = True
             MessageBox.Show(_addinManager.GetString("DOORSCONNECTIONMESSAGE1"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
-        ElseIf accessAdapter = "False" Then
+        ElseIf testResult = "False" Then
             MessageBox.Show(_addinManager.GetString("DOORSCONNECTIONMESSAGE2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
             ' No need to stop DOORS instance
             ' Incase server is not present or invalid username, DBU is terminating automatically 
-            If accessAdapter.Contains("Cannot connect to server") = True Then
+            If testResult.Contains("Cannot connect to server") = True Then
                 ' The branches look for fixed English phrases, so the localized messages appear
                 ' only when the returned text contains them verbatim. Any other text is shown as
                 ' returned.
                 MessageBox.Show(_addinManager.GetString("SERVERNOTCONNECTEDERROR") + " " + DOORSDatabaseLocation.Text, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Illegal port number") = True Then
+            ElseIf testResult.Contains("Illegal port number") = True Then
                 MessageBox.Show(_addinManager.GetString("ILLEGALPORTERROR"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Invalid username or password") = True Then
+            ElseIf testResult.Contains("Invalid username or password") = True Then
                 MessageBox.Show(_addinManager.GetString("INVALIDUSER"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Illegal hostname in") = True Then
+            ElseIf testResult.Contains("Illegal hostname in") = True Then
                 MessageBox.Show(_addinManager.GetString("ILLEGELHOSTERROR") + " " + DOORSDatabaseLocation.Text, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
-                MessageBox.Show(accessAdapter, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(testResult, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
         Cursor.Current = Cursors.Default
@@ -389,15 +389,15 @@ Partial Public Class DOORSTFS_MenuForm
         Dim clientCredentials As NetworkCredential = New NetworkCredential(userName, TFSPassword.Text, tfsDomain)
 
         ' Getting the tfs collection
-        Dim tp As TfsTeamProjectCollection
+        Dim teamProjectCollection As TfsTeamProjectCollection
         Dim workItemStore As WorkItemStore
         Try
             ' Authenticate checks the credentials against the server, and building the
             ' WorkItemStore needs work item tracking to be reachable. _isTFSTested is set only if
             ' both succeed.
-            tp = New TfsTeamProjectCollection(New Uri(TFSUrl.Text), CType(clientCredentials, ICredentials))
-            tp.Authenticate()
-            workItemStore = New WorkItemStore(tp)
+            teamProjectCollection = New TfsTeamProjectCollection(New Uri(TFSUrl.Text), CType(clientCredentials, ICredentials))
+            teamProjectCollection.Authenticate()
+            workItemStore = New WorkItemStore(teamProjectCollection)
         Catch ex As Exception
             MessageBox.Show(GetErrorMessage(ex.Message), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -555,7 +555,7 @@ Partial Public Class DOORSTFS_MenuForm
         ' Any edit invalidates an earlier DOORS test, so Next asks for confirmation again.
         _isDOORSTested = False
         ' Checking whether DOORSDatabaseLocation is Empty
-        Dim portNumber As String = String.Empty
+        Dim databaseLocation As String = String.Empty
         'Checking Database location include Port(@) number 
         '<Serevername>@<Portnumer>  :format
 
@@ -570,14 +570,14 @@ Partial Public Class DOORSTFS_MenuForm
 
             EmptyCollectionAction(1)
         Else
-            portNumber = DOORSDatabaseLocation.Text
+            databaseLocation = DOORSDatabaseLocation.Text
             'Checks server addess is valid or not
             Try
                 ' The location must be server@port. Without "@", Split returns one element and
                 ' index 1 throws into the Catch below. Input like "server@" or "@1234" leaves an
                 ' empty part. Only the first two parts are checked and the port is not checked to
                 ' be numeric, so "srv@abc" passes here.
-                If portNumber.Split("@")(0) = "" Or portNumber.Split("@")(1) = "" Then
+                If databaseLocation.Split("@")(0) = "" Or databaseLocation.Split("@")(1) = "" Then
                     DOORSTFS_ErrorProvider.SetError(DOORSDatabaseLocation, _addinManager.GetString("INVALIDSERVER"))
                     Try
                         ' Adding validation text
