@@ -33,10 +33,7 @@ Partial Public Class DOORSTFS_MenuForm
         Try
             Dim path As String = Nothing
             Dim schedulerConfigNode As XmlNode
-            Dim timeInterval As String
             Dim schedulerXmlDoc As XmlDocument = Nothing
-
-            timeInterval = String.Empty
             Dim schedulerList As XmlNodeList = Nothing
             schedulerConfigNode = Nothing
             ' Getting the configuration file path from registry
@@ -276,11 +273,8 @@ Partial Public Class DOORSTFS_MenuForm
         Try
             Dim path As String = Nothing
             Dim schedulerConfigNode As XmlNode
-            Dim timeInterval As String
             Dim schedulerXmlDoc As XmlDocument = Nothing
             Dim schedulerList As XmlNodeList = Nothing
-
-            timeInterval = String.Empty
 
             ' Getting the configuration file path from registry
             path = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))

@@ -486,7 +486,6 @@ Partial Public Class DOORSTFS_MenuForm
 
             Dim workItem As WorkItem = Nothing
             Dim resultMessage As String = String.Empty
-            Dim isWITLinkCreated As Boolean = False
             Dim linkInformation As String = String.Empty
             Dim successfulDOORSId As String = String.Empty
             Dim viewDOORSItem As String = String.Empty
@@ -589,8 +588,6 @@ Partial Public Class DOORSTFS_MenuForm
                             ' by /P/_workItems#id=42&_a=edit.
                             If (_addinManager.DoorsClassObject.CreateWorkItemLink(resultMessage, workItem, workItemURL, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorDescription)) Then
                                 'DOORS Work Item Link and Work Item Link was succssfully create so add to the success msg box string
-                                isWITLinkCreated = True
-
                                 successfulDOORSId = successfulDOORSId + workItem.Id.ToString() + ": " + workItem.Title + vbCrLf
 
                             Else
