@@ -239,12 +239,12 @@ Partial Public Class DOORSTFS_MenuForm
 
                 Case 1
                     ' "Current" means the first of the selected ids in the results document.
-                    selectedWorkitem = CType(resultsDoc.SelectedItemIds(0), Integer)   ' current file
+                    selectedWorkitem = resultsDoc.SelectedItemIds(0)   ' current file
                     resultList.Add(selectedWorkitem)
                 Case 2
                     ' for Selected work items
                     For Each selectedItem In resultsDoc.SelectedItemIds  ' selected work items 
-                        selectedWorkitem = CType(selectedItem, Integer)
+                        selectedWorkitem = selectedItem
                         resultList.Add(selectedWorkitem)
                     Next
                 Case 3  'for all work item
@@ -608,12 +608,12 @@ Partial Public Class DOORSTFS_MenuForm
 
                 Case 1
                     ' for current file
-                    selectedItem = CType(resultsDoc.SelectedItemIds(0), Integer)   ' current file
+                    selectedItem = resultsDoc.SelectedItemIds(0)   ' current file
                     resultList.Add(selectedItem)
                 Case 2
                     ' for Selected work items
                     For Each item In resultsDoc.SelectedItemIds  ' selected work items 
-                        selectedItem = CType(item, Integer)
+                        selectedItem = item
                         resultList.Add(selectedItem)
                     Next
                 Case 3
