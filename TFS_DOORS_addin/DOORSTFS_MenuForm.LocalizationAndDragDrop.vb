@@ -486,8 +486,7 @@ Partial Public Class DOORSTFS_MenuForm
 
             Dim workItem As WorkItem = Nothing
             Dim resultMessage As String = String.Empty
-            Dim isWITLinkCreated As Boolean = False
-            Dim documentName As String = String.Empty
+            Dim linkInformation As String = String.Empty
             Dim successfulDOORSId As String = String.Empty
             Dim viewDOORSItem As String = String.Empty
             Dim failedDOORSId As String = String.Empty
@@ -570,14 +569,14 @@ Partial Public Class DOORSTFS_MenuForm
                 ' Link information is fetched once and reused for every dropped item.
                 Try
                     'Get link information
-                    documentName = _addinManager.GetLinkInformation()
+                    linkInformation = _addinManager.GetLinkInformation()
 
                     For Each workItem In selectedWorkItems
 
                         ' Each item is linked on the work item side first and then in DOORS. On
                         ' success errorDescription is reset, so the later length check reflects
                         ' only the DOORS call.
-                        If _addinManager.CreateWitLinkAfterDragDrop(workItem, resultMessage, True, errorDescription, documentName) Then
+                        If _addinManager.CreateWitLinkAfterDragDrop(workItem, resultMessage, True, errorDescription, linkInformation) Then
                             'Work Item processing was successful
                             errorDescription = String.Empty
 
@@ -589,8 +588,6 @@ Partial Public Class DOORSTFS_MenuForm
                             ' by /P/_workItems#id=42&_a=edit.
                             If (_addinManager.DoorsClassObject.CreateWorkItemLink(resultMessage, workItem, workItemURL, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorDescription)) Then
                                 'DOORS Work Item Link and Work Item Link was succssfully create so add to the success msg box string
-                                isWITLinkCreated = True
-
                                 successfulDOORSId = successfulDOORSId + workItem.Id.ToString() + ": " + workItem.Title + vbCrLf
 
                             Else

@@ -33,10 +33,7 @@ Partial Public Class DOORSTFS_MenuForm
         Try
             Dim path As String = Nothing
             Dim schedulerConfigNode As XmlNode
-            Dim timeInterval As String
             Dim schedulerXmlDoc As XmlDocument = Nothing
-
-            timeInterval = String.Empty
             Dim schedulerList As XmlNodeList = Nothing
             schedulerConfigNode = Nothing
             ' Getting the configuration file path from registry
@@ -102,14 +99,14 @@ Partial Public Class DOORSTFS_MenuForm
     ''' <remarks></remarks>
     Private Sub DOORSTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DOORSTest.Click
         Cursor.Current = Cursors.WaitCursor
-        Dim accessAdapter As String = String.Empty
+        Dim testResult As String = String.Empty
         Dim doorsServer As DOORS = New DOORS
 
         ' Testing the database
-        accessAdapter = doorsServer.TestDOORS(DOORSDatabaseLocation.Text, DOORSUserName.Text, DOORSPassword.Text)
+        testResult = doorsServer.TestDOORS(DOORSDatabaseLocation.Text, DOORSUserName.Text, DOORSPassword.Text)
         ' TestDOORS reports through a string. "True" means success, "False" means failure, and
         ' anything else is error text from the DOORS side, matched below by substring.
-        If accessAdapter = "True" Then
+        If testResult = "True" Then
 
             ' Stopping DBU instance
             doorsServer.StopDoors()
@@ -117,25 +114,25 @@ Partial Public Class DOORSTFS_MenuForm
             _isDOORSTested = True
             MessageBox.Show(_addinManager.GetString("DOORSCONNECTIONMESSAGE1"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
-        ElseIf accessAdapter = "False" Then
+        ElseIf testResult = "False" Then
             MessageBox.Show(_addinManager.GetString("DOORSCONNECTIONMESSAGE2"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
             ' No need to stop DOORS instance
             ' Incase server is not present or invalid username, DBU is terminating automatically 
-            If accessAdapter.Contains("Cannot connect to server") = True Then
+            If testResult.Contains("Cannot connect to server") = True Then
                 ' The branches look for fixed English phrases, so the localized messages appear
                 ' only when the returned text contains them verbatim. Any other text is shown as
                 ' returned.
                 MessageBox.Show(_addinManager.GetString("SERVERNOTCONNECTEDERROR") + " " + DOORSDatabaseLocation.Text, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Illegal port number") = True Then
+            ElseIf testResult.Contains("Illegal port number") = True Then
                 MessageBox.Show(_addinManager.GetString("ILLEGALPORTERROR"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Invalid username or password") = True Then
+            ElseIf testResult.Contains("Invalid username or password") = True Then
                 MessageBox.Show(_addinManager.GetString("INVALIDUSER"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ElseIf accessAdapter.Contains("Illegal hostname in") = True Then
+            ElseIf testResult.Contains("Illegal hostname in") = True Then
                 MessageBox.Show(_addinManager.GetString("ILLEGELHOSTERROR") + " " + DOORSDatabaseLocation.Text, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
-                MessageBox.Show(accessAdapter, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(testResult, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
         Cursor.Current = Cursors.Default
@@ -276,11 +273,8 @@ Partial Public Class DOORSTFS_MenuForm
         Try
             Dim path As String = Nothing
             Dim schedulerConfigNode As XmlNode
-            Dim timeInterval As String
             Dim schedulerXmlDoc As XmlDocument = Nothing
             Dim schedulerList As XmlNodeList = Nothing
-
-            timeInterval = String.Empty
 
             ' Getting the configuration file path from registry
             path = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "ConfigurationFilePath", Nothing))
@@ -297,31 +291,29 @@ Partial Public Class DOORSTFS_MenuForm
                 ' Checking whether scheduler configuration exists
                 If schedulerList.Count = 0 Then
                     Dim element As XmlElement
-                    Dim tfsElement As XmlElement
+                    Dim doorsElement As XmlElement
                     element = schedulerXmlDoc.CreateElement("schedulerconfiguration")
 
                     ' Creating element for Doors settings
-                    tfsElement = schedulerXmlDoc.CreateElement("DOORS")
-                    ' tfsElement holds the DOORS settings here, and doorsElement below holds the
-                    ' TFS settings.
-                    tfsElement.SetAttribute("DataBaseLocation", _doorsDatabase)
-                    tfsElement.SetAttribute("UserName", _doorsUser)
-                    tfsElement.SetAttribute("Password", crypt.Encrypt(_doorsUserpassword))
+                    doorsElement = schedulerXmlDoc.CreateElement("DOORS")
+                    doorsElement.SetAttribute("DataBaseLocation", _doorsDatabase)
+                    doorsElement.SetAttribute("UserName", _doorsUser)
+                    doorsElement.SetAttribute("Password", crypt.Encrypt(_doorsUserpassword))
 
                     ' Creating element for TFS settings
-                    Dim doorsElement As XmlElement
-                    doorsElement = schedulerXmlDoc.CreateElement("TFS")
-                    doorsElement.SetAttribute("TFSUrl", _tfsServer)
-                    doorsElement.SetAttribute("DomainName", _tfsDomain)
-                    doorsElement.SetAttribute("UserName", _tfsUser)
-                    doorsElement.SetAttribute("Password", crypt.Encrypt(_tfsUserpassword))
+                    Dim tfsElement As XmlElement
+                    tfsElement = schedulerXmlDoc.CreateElement("TFS")
+                    tfsElement.SetAttribute("TFSUrl", _tfsServer)
+                    tfsElement.SetAttribute("DomainName", _tfsDomain)
+                    tfsElement.SetAttribute("UserName", _tfsUser)
+                    tfsElement.SetAttribute("Password", crypt.Encrypt(_tfsUserpassword))
 
                     ' Append order defines the file format: DOORS first at ChildNodes(0), TFS
                     ' second at ChildNodes(1). The update branch below and
                     ' InitializeConfigureSchedulerTab both read the elements by these positions,
                     ' so changing the order breaks both.
-                    element.AppendChild(tfsElement)
                     element.AppendChild(doorsElement)
+                    element.AppendChild(tfsElement)
                     ' The new element goes under the document root of the loaded file.
                     schedulerXmlDoc.DocumentElement.AppendChild(element)
                 Else
@@ -391,15 +383,15 @@ Partial Public Class DOORSTFS_MenuForm
         Dim clientCredentials As NetworkCredential = New NetworkCredential(userName, TFSPassword.Text, tfsDomain)
 
         ' Getting the tfs collection
-        Dim tp As TfsTeamProjectCollection
+        Dim teamProjectCollection As TfsTeamProjectCollection
         Dim workItemStore As WorkItemStore
         Try
             ' Authenticate checks the credentials against the server, and building the
             ' WorkItemStore needs work item tracking to be reachable. _isTFSTested is set only if
             ' both succeed.
-            tp = New TfsTeamProjectCollection(New Uri(TFSUrl.Text), CType(clientCredentials, ICredentials))
-            tp.Authenticate()
-            workItemStore = New WorkItemStore(tp)
+            teamProjectCollection = New TfsTeamProjectCollection(New Uri(TFSUrl.Text), CType(clientCredentials, ICredentials))
+            teamProjectCollection.Authenticate()
+            workItemStore = New WorkItemStore(teamProjectCollection)
         Catch ex As Exception
             MessageBox.Show(GetErrorMessage(ex.Message), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -557,7 +549,7 @@ Partial Public Class DOORSTFS_MenuForm
         ' Any edit invalidates an earlier DOORS test, so Next asks for confirmation again.
         _isDOORSTested = False
         ' Checking whether DOORSDatabaseLocation is Empty
-        Dim portNumber As String = String.Empty
+        Dim databaseLocation As String = String.Empty
         'Checking Database location include Port(@) number 
         '<Serevername>@<Portnumer>  :format
 
@@ -572,14 +564,14 @@ Partial Public Class DOORSTFS_MenuForm
 
             EmptyCollectionAction(1)
         Else
-            portNumber = DOORSDatabaseLocation.Text
+            databaseLocation = DOORSDatabaseLocation.Text
             'Checks server addess is valid or not
             Try
                 ' The location must be server@port. Without "@", Split returns one element and
                 ' index 1 throws into the Catch below. Input like "server@" or "@1234" leaves an
                 ' empty part. Only the first two parts are checked and the port is not checked to
                 ' be numeric, so "srv@abc" passes here.
-                If portNumber.Split("@")(0) = "" Or portNumber.Split("@")(1) = "" Then
+                If databaseLocation.Split("@")(0) = "" Or databaseLocation.Split("@")(1) = "" Then
                     DOORSTFS_ErrorProvider.SetError(DOORSDatabaseLocation, _addinManager.GetString("INVALIDSERVER"))
                     Try
                         ' Adding validation text

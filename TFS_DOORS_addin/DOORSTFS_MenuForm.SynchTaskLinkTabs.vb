@@ -23,7 +23,7 @@ Partial Public Class DOORSTFS_MenuForm
         Dim resultsDoc As IResultsDocument = Nothing
         Dim synchErrorMessage As StringBuilder = New StringBuilder()
         Dim failureCount As Integer = 0
-        Dim gwi As String = String.Empty
+        Dim synchronizedWorkItems As String = String.Empty
         Dim errorWorkItemMessage As String = String.Empty
         Dim workitemIDCollection As Collection = New Collection()
         Try
@@ -71,7 +71,7 @@ Partial Public Class DOORSTFS_MenuForm
                     ' Any exception from a single item is reported as a closed development
                     ' environment; only AddinException is caught further out, so this conversion
                     ' is what reaches RaiseException.
-                    _addinManager.SynchronizeWorkItem(workItem, isSynchronizeInitiated, errorMessage, synchErrorMessage, failureCount, gwi)
+                    _addinManager.SynchronizeWorkItem(workItem, isSynchronizeInitiated, errorMessage, synchErrorMessage, failureCount, synchronizedWorkItems)
                 Catch ex As Exception
                     TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.VSCLOSED)
                     Throw New AddinException((TFS_DOORS_addin.TFS_Doors_ErrorCode.VisualStudioClosedException), _addinManager.GetString("VISUALSTUDIOCLOSEDMESSAG1") + vbNewLine + _addinManager.GetString("VISUALSTUDIOCLOSEDMESSAG2"))
@@ -143,11 +143,11 @@ Partial Public Class DOORSTFS_MenuForm
                             ' failureCount is reused as the success count for the message, e.g. 5
                             ' items with 2 failures gives 5 - 2 = 3 shown as "3 of 5".
                             failureCount = workItemIdList.Count - failureCount
-                            TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), Convert.ToString(synchErrorMessage) + vbNewLine + " " + My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi)
+                            TracingHelper.GetInstance().WriteError((System.Reflection.MethodBase.GetCurrentMethod()), Convert.ToString(synchErrorMessage) + vbNewLine + " " + My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems)
                             MessageBox.Show(String.Format(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE8"), Convert.ToString(failureCount), Convert.ToString(workItemIdList.Count)), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                     Else
-                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi + vbNewLine)
+                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems + vbNewLine)
                         MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE11"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End If
@@ -155,7 +155,7 @@ Partial Public Class DOORSTFS_MenuForm
                 ' all.
                 If (workItemIdList.Count = 1) Then
                     If (synchErrorMessage.Length = 0) Then
-                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + gwi + vbNewLine)
+                        TracingHelper.GetInstance().WriteVerbrose((System.Reflection.MethodBase.GetCurrentMethod()), My.Resources.SYNCHCOMPLTEDFORWIT + vbNewLine + synchronizedWorkItems + vbNewLine)
                         MessageBox.Show(_addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE11"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         errorWorkItemMessage = Convert.ToString(synchErrorMessage)
@@ -239,12 +239,12 @@ Partial Public Class DOORSTFS_MenuForm
 
                 Case 1
                     ' "Current" means the first of the selected ids in the results document.
-                    selectedWorkitem = CType(resultsDoc.SelectedItemIds(0), Integer)   ' current file
+                    selectedWorkitem = resultsDoc.SelectedItemIds(0)   ' current file
                     resultList.Add(selectedWorkitem)
                 Case 2
                     ' for Selected work items
                     For Each selectedItem In resultsDoc.SelectedItemIds  ' selected work items 
-                        selectedWorkitem = CType(selectedItem, Integer)
+                        selectedWorkitem = selectedItem
                         resultList.Add(selectedWorkitem)
                     Next
                 Case 3  'for all work item
@@ -309,12 +309,12 @@ Partial Public Class DOORSTFS_MenuForm
             _itemSelection = CType(radioButton.Tag, Integer)
             'setting workitem count as per checked radio button value
             If (_itemSelection = 3) Then
-                ' "All" copies the total count label; "Selected" shows _selectedWorkItem.
+                ' "All" copies the total count label; "Selected" shows _selectedWorkItemCount.
                 TFSTab_SelectedWorkitems.Text = TFSTab_TotalWorkItems.Text
             ElseIf (_itemSelection = 1) Then
                 TFSTab_SelectedWorkitems.Text = "1"
             ElseIf (_itemSelection = 2) Then
-                TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItem)
+                TFSTab_SelectedWorkitems.Text = Convert.ToString(_selectedWorkItemCount)
             End If
 
         End If
@@ -608,12 +608,12 @@ Partial Public Class DOORSTFS_MenuForm
 
                 Case 1
                     ' for current file
-                    selectedItem = CType(resultsDoc.SelectedItemIds(0), Integer)   ' current file
+                    selectedItem = resultsDoc.SelectedItemIds(0)   ' current file
                     resultList.Add(selectedItem)
                 Case 2
                     ' for Selected work items
                     For Each item In resultsDoc.SelectedItemIds  ' selected work items 
-                        selectedItem = CType(item, Integer)
+                        selectedItem = item
                         resultList.Add(selectedItem)
                     Next
                 Case 3
