@@ -239,22 +239,22 @@ Public Class SchedulerControl
     ''' <remarks>None</remarks>
     Private Sub SchedulerControl_Enter(sender As Object, e As EventArgs) Handles Me.Enter
         Try
-            Dim wiTypeAssociation As Boolean = False
+            Dim schedulerConfigured As Boolean = False
             'Checking registry value for checking presence of scheduler configuration setting.
             Try
                 ' A missing registry value gives Nothing, and Convert.ToBoolean turns that into
                 ' False. A value that cannot be converted is logged and also treated as False.
-                wiTypeAssociation = Convert.ToBoolean(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "SchedulerConfiguration", Nothing))
+                schedulerConfigured = Convert.ToBoolean(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "SchedulerConfiguration", Nothing))
             Catch ex As Exception
                 If (TypeOf ex Is AddinException = False) Then
                     _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.FETCHINGREGISTRYVALUES & ex.Message)
                 End If
-                wiTypeAssociation = False
+                schedulerConfigured = False
             End Try
 
             'If scheduler is configured then it will check for presence of link bet WI and DOORS Object to proceed further. 
             'If link is present then it will populate scheduler control else It will show the appropriate message.
-            If wiTypeAssociation = True Then
+            If schedulerConfigured = True Then
                 IsScheduleDisable = False
                 ' Any link on the work item counts, whatever its type.
                 If _workItem.Links.Count > 0 Then
