@@ -576,7 +576,7 @@ Public Class SchedulerControl
     End Sub
 
 
-    Private Sub Scheduler_RecurringTask_CheckedChanged(sender As Object, e As EventArgs) Handles Scheduler_Recur.CheckedChanged
+    Private Sub Scheduler_Recur_CheckedChanged(sender As Object, e As EventArgs) Handles Scheduler_Recur.CheckedChanged
         IsDirety = True
         Call GetRecurringTaskCheckedValue()
     End Sub
