@@ -976,7 +976,7 @@ Public Class SchedulerControl
         Dim endMode As Integer = 0
         Dim endAfter As Integer = 1
         Dim lastExecutionTime As DateTime = New DateTime()
-        Dim executionStatus As Integer = 0
+        Dim occurencesDone As Integer = 0
         Dim schedulerInfoObject As SchedulerInfo = Nothing
 
         Try
@@ -1070,7 +1070,7 @@ Public Class SchedulerControl
                                        endAfter, _
                                        endOn, _
                                        lastExecutionTime, _
-                                       executionStatus)
+                                       occurencesDone)
             _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFOCREATIONSUCCESS & Convert.ToString(workItemId))
 
             'Create Xml file for scheduler info object corresponding to workitem id.
