@@ -737,7 +737,6 @@ Public Class SchedulerControl
     ''' <remarks>On success record will insert in the schedule information file.</remarks>
     ''' <remarks>In case any expection schedule information file will unchanged.</remarks>
     Private Sub CreateScheduleInfoXmlFile(ByVal scheduleInfo As SchedulerInfo)
-        Dim scheduleInfoFileFS As FileStream = Nothing
         Dim schedulingRow As DataRow = Nothing
         ' This runs outside the Try, so a path-reading failure reaches the caller as the
         ' AddinException from ReadSchedulerInfoFilePath and is not wrapped again here.
@@ -843,8 +842,6 @@ Public Class SchedulerControl
 
         Dim binaryMask As String = String.Empty
         Dim maskLength As Integer = 0
-        Dim maskPadLength As Integer = 0
-        maskPadLength = 0
         maskLength = 0
         ' The mask is the inverse of GetDaysofWeekMask. It is written in base 2 and left-padded to
         ' 8 characters. Index 0 is never read, index 1 is Sunday and index 7 is Saturday. For
@@ -854,7 +851,6 @@ Public Class SchedulerControl
 
         maskLength = binaryMask.Length
         If (maskLength < 8) Then
-            maskPadLength = 8 - maskLength
             binaryMask = binaryMask.PadLeft(8, "0")
         End If
         If binaryMask(1) = "1" Then
