@@ -534,13 +534,13 @@ Public Class SchedulerControl
                     Scheduler_EndDate.Value = endOn
                 End If
                 Call SetEnablePropertyOfGroupBoxes(Scheduler_EnableScheduling.Checked)
-                _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAYSUCCESS & vbNewLine & Convert.ToString(schedulerInfoElement.ChildNodes(0).InnerText))
+                _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAYSUCCESS & vbNewLine & schedulerInfoElement.ChildNodes(0).InnerText)
             Else
                 Call SetSchedulerTabControl()
             End If
         Catch ex As Exception
             If (TypeOf ex Is AddinException = False) Then
-                _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAY & Convert.ToString(schedulerInfoElement.ChildNodes(0).InnerText) & vbNewLine & ex.Message)
+                _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAY & schedulerInfoElement.ChildNodes(0).InnerText & vbNewLine & ex.Message)
             End If
             Throw New AddinException(TFS_Doors_ErrorCode.FetchWIScheduleData, ex.Message)
         End Try
