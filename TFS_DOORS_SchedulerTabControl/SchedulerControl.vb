@@ -505,15 +505,15 @@ Public Class SchedulerControl
                 ' The stored codes are: recurring mode 1 is daily, 2 is weekly, and anything else
                 ' falls back to daily every 1 day. Daily mode 1 is every n days, and anything else
                 ' is every weekday.
-                If recurringMode = 1 Then
+                If recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.DAILY Then
                     Scheduler_Daily.Checked = True
-                    If dailyRecurrenceMode = 1 Then
+                    If dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERY Then
                         Scheduler_DailyOptions.Scheduler_EveryDay.Checked = True
                         Scheduler_DailyOptions.Scheduler_NoOfDays.Text = everyDaysOn.ToString()
                     Else
                         Scheduler_DailyOptions.Scheduler_EveryWeekday.Checked = True
                     End If
-                ElseIf recurringMode = 2 Then
+                ElseIf recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.WEEKLY Then
                     Scheduler_Weekly.Checked = True
                     Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Text = weeksOn.ToString()
                     Call SetDaysofWeekMask(daysofWeekMask)
@@ -524,12 +524,12 @@ Public Class SchedulerControl
                 End If
                 ' The stored end modes are 0 for no end, 1 for after n occurrences and 2 for on a
                 ' date. Any other value leaves the Range radio buttons as they were.
-                If endMode = 0 Then
+                If endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NOENDEVER Then
                     Scheduler_NoEndSpecified.Checked = True
-                ElseIf endMode = 1 Then
+                ElseIf endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NUMBEROFOCCURENCE Then
                     Scheduler_EndAfter.Checked = True
                     Scheduler_NoOfOcurrences.Text = endAfter.ToString()
-                ElseIf endMode = 2 Then
+                ElseIf endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.UNTILEDATE Then
                     Scheduler_EndOn.Checked = True
                     Scheduler_EndDate.Value = endOn
                 End If
@@ -992,10 +992,10 @@ Public Class SchedulerControl
             ' mode 0, every 1 day, 1 week, mask 0, end mode 0, end after 1 and a default end date.
             If isRecur = True Then
                 If (Scheduler_Daily.Checked = True) Then
-                    recurringMode = 1
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.DAILY
                     'Every day recurrence
                     If (Scheduler_DailyOptions.Scheduler_EveryDay.Checked = True) Then
-                        dailyRecurrenceMode = 1
+                        dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERY
                         ' An empty box is saved as 1. The warning is shown, the box is refilled
                         ' with "1" and everyDaysOn keeps its default. Text that is not a whole
                         ' number within Int16 range makes Convert.ToInt16 throw, and the save is
@@ -1008,10 +1008,10 @@ Public Class SchedulerControl
                         End If
                     Else
                         'WeekDay recurrence
-                        dailyRecurrenceMode = 2
+                        dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERYWEEKDAY
                     End If
                 ElseIf (Scheduler_Weekly.Checked = True) Then
-                    recurringMode = 2
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.WEEKLY
                     'Weekly Recurrence
                     If (Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Enabled = True And Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Text = "") Then
                         MessageBox.Show(_schedulerTabUIResourceManager.GetString("EVERYWEEKSONMESSAGE"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1021,15 +1021,15 @@ Public Class SchedulerControl
                     End If
                     daysofWeekMask = GetDaysofWeekMask()
                 Else
-                    recurringMode = 0
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.None
                 End If
                 'End Condition for recurring task
                 'No end specified condition
                 If Scheduler_NoEndSpecified.Checked = True Then
-                    endMode = 0
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NOENDEVER
                 ElseIf Scheduler_EndAfter.Checked = True Then
                     'End after no of occurences condition
-                    endMode = 1
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NUMBEROFOCCURENCE
                     ' The designer limits this box to 3 characters, so any numeric entry fits
                     ' Int16. An empty box is saved as 1.
                     If Scheduler_NoOfOcurrences.Enabled = True And Scheduler_NoOfOcurrences.Text = "" Then
@@ -1040,7 +1040,7 @@ Public Class SchedulerControl
                     End If
                 ElseIf Scheduler_EndOn.Checked = True Then
                     'End on specific date condition
-                    endMode = 2
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.UNTILEDATE
                     ' This compares full date and time values. An end date earlier than the start
                     ' is replaced with the start date's value before it is stored.
                     If (Scheduler_EndDate.Value < Scheduler_StartDate.Value) Then
