@@ -239,22 +239,22 @@ Public Class SchedulerControl
     ''' <remarks>None</remarks>
     Private Sub SchedulerControl_Enter(sender As Object, e As EventArgs) Handles Me.Enter
         Try
-            Dim wiTypeAssociation As Boolean = False
+            Dim schedulerConfigured As Boolean = False
             'Checking registry value for checking presence of scheduler configuration setting.
             Try
                 ' A missing registry value gives Nothing, and Convert.ToBoolean turns that into
                 ' False. A value that cannot be converted is logged and also treated as False.
-                wiTypeAssociation = Convert.ToBoolean(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "SchedulerConfiguration", Nothing))
+                schedulerConfigured = Convert.ToBoolean(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\IBM\DOORS\DOORS_TFS", "SchedulerConfiguration", Nothing))
             Catch ex As Exception
                 If (TypeOf ex Is AddinException = False) Then
                     _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.FETCHINGREGISTRYVALUES & ex.Message)
                 End If
-                wiTypeAssociation = False
+                schedulerConfigured = False
             End Try
 
             'If scheduler is configured then it will check for presence of link bet WI and DOORS Object to proceed further. 
             'If link is present then it will populate scheduler control else It will show the appropriate message.
-            If wiTypeAssociation = True Then
+            If schedulerConfigured = True Then
                 IsScheduleDisable = False
                 ' Any link on the work item counts, whatever its type.
                 If _workItem.Links.Count > 0 Then
@@ -505,15 +505,15 @@ Public Class SchedulerControl
                 ' The stored codes are: recurring mode 1 is daily, 2 is weekly, and anything else
                 ' falls back to daily every 1 day. Daily mode 1 is every n days, and anything else
                 ' is every weekday.
-                If recurringMode = 1 Then
+                If recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.DAILY Then
                     Scheduler_Daily.Checked = True
-                    If dailyRecurrenceMode = 1 Then
+                    If dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERY Then
                         Scheduler_DailyOptions.Scheduler_EveryDay.Checked = True
                         Scheduler_DailyOptions.Scheduler_NoOfDays.Text = everyDaysOn.ToString()
                     Else
                         Scheduler_DailyOptions.Scheduler_EveryWeekday.Checked = True
                     End If
-                ElseIf recurringMode = 2 Then
+                ElseIf recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.WEEKLY Then
                     Scheduler_Weekly.Checked = True
                     Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Text = weeksOn.ToString()
                     Call SetDaysofWeekMask(daysofWeekMask)
@@ -524,23 +524,23 @@ Public Class SchedulerControl
                 End If
                 ' The stored end modes are 0 for no end, 1 for after n occurrences and 2 for on a
                 ' date. Any other value leaves the Range radio buttons as they were.
-                If endMode = 0 Then
+                If endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NOENDEVER Then
                     Scheduler_NoEndSpecified.Checked = True
-                ElseIf endMode = 1 Then
+                ElseIf endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NUMBEROFOCCURENCE Then
                     Scheduler_EndAfter.Checked = True
                     Scheduler_NoOfOcurrences.Text = endAfter.ToString()
-                ElseIf endMode = 2 Then
+                ElseIf endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.UNTILEDATE Then
                     Scheduler_EndOn.Checked = True
                     Scheduler_EndDate.Value = endOn
                 End If
                 Call SetEnablePropertyOfGroupBoxes(Scheduler_EnableScheduling.Checked)
-                _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAYSUCCESS & vbNewLine & Convert.ToString(schedulerInfoElement.ChildNodes(0).InnerText))
+                _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAYSUCCESS & vbNewLine & schedulerInfoElement.ChildNodes(0).InnerText)
             Else
                 Call SetSchedulerTabControl()
             End If
         Catch ex As Exception
             If (TypeOf ex Is AddinException = False) Then
-                _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAY & Convert.ToString(schedulerInfoElement.ChildNodes(0).InnerText) & vbNewLine & ex.Message)
+                _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFODISPLAY & schedulerInfoElement.ChildNodes(0).InnerText & vbNewLine & ex.Message)
             End If
             Throw New AddinException(TFS_Doors_ErrorCode.FetchWIScheduleData, ex.Message)
         End Try
@@ -576,7 +576,7 @@ Public Class SchedulerControl
     End Sub
 
 
-    Private Sub Scheduler_RecurringTask_CheckedChanged(sender As Object, e As EventArgs) Handles Scheduler_Recur.CheckedChanged
+    Private Sub Scheduler_Recur_CheckedChanged(sender As Object, e As EventArgs) Handles Scheduler_Recur.CheckedChanged
         IsDirety = True
         Call GetRecurringTaskCheckedValue()
     End Sub
@@ -737,7 +737,6 @@ Public Class SchedulerControl
     ''' <remarks>On success record will insert in the schedule information file.</remarks>
     ''' <remarks>In case any expection schedule information file will unchanged.</remarks>
     Private Sub CreateScheduleInfoXmlFile(ByVal scheduleInfo As SchedulerInfo)
-        Dim scheduleInfoFileFS As FileStream = Nothing
         Dim schedulingRow As DataRow = Nothing
         ' This runs outside the Try, so a path-reading failure reaches the caller as the
         ' AddinException from ReadSchedulerInfoFilePath and is not wrapped again here.
@@ -843,8 +842,6 @@ Public Class SchedulerControl
 
         Dim binaryMask As String = String.Empty
         Dim maskLength As Integer = 0
-        Dim maskPadLength As Integer = 0
-        maskPadLength = 0
         maskLength = 0
         ' The mask is the inverse of GetDaysofWeekMask. It is written in base 2 and left-padded to
         ' 8 characters. Index 0 is never read, index 1 is Sunday and index 7 is Saturday. For
@@ -854,7 +851,6 @@ Public Class SchedulerControl
 
         maskLength = binaryMask.Length
         If (maskLength < 8) Then
-            maskPadLength = 8 - maskLength
             binaryMask = binaryMask.PadLeft(8, "0")
         End If
         If binaryMask(1) = "1" Then
@@ -976,7 +972,7 @@ Public Class SchedulerControl
         Dim endMode As Integer = 0
         Dim endAfter As Integer = 1
         Dim lastExecutionTime As DateTime = New DateTime()
-        Dim executionStatus As Integer = 0
+        Dim occurencesDone As Integer = 0
         Dim schedulerInfoObject As SchedulerInfo = Nothing
 
         Try
@@ -996,10 +992,10 @@ Public Class SchedulerControl
             ' mode 0, every 1 day, 1 week, mask 0, end mode 0, end after 1 and a default end date.
             If isRecur = True Then
                 If (Scheduler_Daily.Checked = True) Then
-                    recurringMode = 1
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.DAILY
                     'Every day recurrence
                     If (Scheduler_DailyOptions.Scheduler_EveryDay.Checked = True) Then
-                        dailyRecurrenceMode = 1
+                        dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERY
                         ' An empty box is saved as 1. The warning is shown, the box is refilled
                         ' with "1" and everyDaysOn keeps its default. Text that is not a whole
                         ' number within Int16 range makes Convert.ToInt16 throw, and the save is
@@ -1012,10 +1008,10 @@ Public Class SchedulerControl
                         End If
                     Else
                         'WeekDay recurrence
-                        dailyRecurrenceMode = 2
+                        dailyRecurrenceMode = TFS_DOORS_SchedulerExecution.Recurrence.DailyMode.EVERYWEEKDAY
                     End If
                 ElseIf (Scheduler_Weekly.Checked = True) Then
-                    recurringMode = 2
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.WEEKLY
                     'Weekly Recurrence
                     If (Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Enabled = True And Scheduler_WeeklyOptions.Scheduler_NoOfWeeks.Text = "") Then
                         MessageBox.Show(_schedulerTabUIResourceManager.GetString("EVERYWEEKSONMESSAGE"), "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1025,15 +1021,15 @@ Public Class SchedulerControl
                     End If
                     daysofWeekMask = GetDaysofWeekMask()
                 Else
-                    recurringMode = 0
+                    recurringMode = TFS_DOORS_SchedulerExecution.Recurrence.RecurrenceType.None
                 End If
                 'End Condition for recurring task
                 'No end specified condition
                 If Scheduler_NoEndSpecified.Checked = True Then
-                    endMode = 0
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NOENDEVER
                 ElseIf Scheduler_EndAfter.Checked = True Then
                     'End after no of occurences condition
-                    endMode = 1
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.NUMBEROFOCCURENCE
                     ' The designer limits this box to 3 characters, so any numeric entry fits
                     ' Int16. An empty box is saved as 1.
                     If Scheduler_NoOfOcurrences.Enabled = True And Scheduler_NoOfOcurrences.Text = "" Then
@@ -1044,7 +1040,7 @@ Public Class SchedulerControl
                     End If
                 ElseIf Scheduler_EndOn.Checked = True Then
                     'End on specific date condition
-                    endMode = 2
+                    endMode = TFS_DOORS_SchedulerExecution.RecurrenceBase.EndMode.UNTILEDATE
                     ' This compares full date and time values. An end date earlier than the start
                     ' is replaced with the start date's value before it is stored.
                     If (Scheduler_EndDate.Value < Scheduler_StartDate.Value) Then
@@ -1070,7 +1066,7 @@ Public Class SchedulerControl
                                        endAfter, _
                                        endOn, _
                                        lastExecutionTime, _
-                                       executionStatus)
+                                       occurencesDone)
             _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod(), My.Resources.SCHEDULEINFOCREATIONSUCCESS & Convert.ToString(workItemId))
 
             'Create Xml file for scheduler info object corresponding to workitem id.
