@@ -127,7 +127,6 @@ Public Class TabManager
   ' Return the URL of the team project collection of the work item.
   Private Function GetWorkItemUrl(ByVal workItem As WorkItem) As String
 
-    Dim workItemRevision As Integer = 0
     Dim teamProjectCollection As Microsoft.TeamFoundation.Client.TfsTeamProjectCollection = Nothing
 
     Dim workItemUrl As String = String.Empty
@@ -503,11 +502,8 @@ Public Class TabManager
                                      ByRef supression As Boolean, ByRef errorMessage As String) As Boolean
 
     Dim tempResult As Boolean = False
-    Dim pos As Integer = 0
-    Dim tempMessage As String = String.Empty
     Dim count As Integer = 0
     Dim tempWorkItem As WorkItem = Nothing
-    Dim tempLink As Link = Nothing
     Dim tempResponse As DialogResult = DialogResult.None
     Dim message As String = String.Empty
 
@@ -620,7 +616,6 @@ Public Class TabManager
 
   Public Function DoDrop(ByVal sender As Object, ByVal eventArgs As DragEventArgs) As Boolean
     Dim tempReponse As Boolean
-    Dim tempUri As String = String.Empty
     Dim doorsUri As String = String.Empty
     Dim tempMessage As String = String.Empty
 
@@ -630,8 +625,6 @@ Public Class TabManager
     Dim workItem As WorkItem = Nothing
 
     Dim workItemTestUrl As String = String.Empty
-
-    Dim outlinkComment As String = Nothing
 
     tempReponse = False
     workItemIDUri = Nothing
@@ -786,7 +779,6 @@ Public Class TabManager
     Dim deletedObject As Boolean
     Dim configuredDoorsInfo As String = String.Empty
     Dim tempResponse As DialogResult = DialogResult.None
-    Dim counter As Integer = 0
 
     _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.CREATEWITLINKAFTERDRAGDROP & " " & tempWorkItem.Id.ToString() & My.Resources.REV & " " & tempWorkItem.Rev.ToString() & " " & My.Resources.URL & " " & doorsUrl)
 
@@ -890,7 +882,6 @@ Public Class TabManager
 
     ' CreateDOORS Link
     Dim tempResult As Boolean = False
-    Dim pos As Integer = -1
     Dim doorsLink As Link = Nothing
     Dim outUrl As String = String.Empty
 
@@ -1048,28 +1039,20 @@ Public Class TabManager
     Dim doorsInfo As String
     Dim xmlDocument As System.Xml.XmlDocument
     Dim attributes As System.Xml.XmlAttributeCollection
-    Dim createLinkOption As Boolean
     Dim canWriteLink As Boolean
     Dim deletedObject As Boolean
-    Dim mblnSuccess As Boolean
-    Dim errorMesg As String = String.Empty
 
     Dim tempResponse As DialogResult = DialogResult.None
-    Dim configuredDoorsInfo As String = String.Empty
     Dim tempOutLink As Microsoft.TeamFoundation.WorkItemTracking.Client.Link = Nothing
-    Dim doorsInfo2 As String = String.Empty
     Dim tempResponse2 As DialogResult = DialogResult.None
 
     doorsInfo = String.Empty
     xmlDocument = New XmlDocument
     xmlDocument.XmlResolver = Nothing
     attributes = Nothing
-    createLinkOption = False
     canWriteLink = False
     deletedObject = False
-    mblnSuccess = False
     tempLink = Nothing
-    configuredDoorsInfo = String.Empty
 
     ' With no links the result is True whichever answer is given. Only "No" sets the "No Links
     ' Copied." sentinel.
