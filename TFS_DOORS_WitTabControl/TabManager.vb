@@ -30,13 +30,11 @@ Public Class TabManager
   ' --------------------------------------------------------------------------------
 
   Public Sub New()
-    Dim tempDoorsClass As DOORS = Nothing
     ' _doors is assigned only after DOORS construction succeeds. A failure is logged and raised
     ' as DOORS_NOT_CONNECTED, so construction never completes without one.
     Try
       ' Create DOORS object
-      tempDoorsClass = New DOORS
-      _doors = tempDoorsClass
+      _doors = New DOORS
     Catch excp As Exception
       _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.OBJECTCREATIONERROR)
       Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.DOORS_NOT_CONNECTED, _addinManager.GetString("DOORSOBJECTERROR"))
@@ -66,7 +64,7 @@ Public Class TabManager
     ' Only handle work item tracking documents.
     If TypeOf (eventArgs.Document) Is IWorkItemTrackingDocument Then
 
-      document = CType(eventArgs.Document, IWorkItemTrackingDocument)
+      document = eventArgs.Document
 
       _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.SELECTIONCHANGED1 & " " & document.CanonicalId)
 
@@ -133,7 +131,7 @@ Public Class TabManager
 
     ' Only the collection URI is returned. Callers append the project and the id.
     teamProjectCollection = workItem.Store.TeamProjectCollection
-    workItemUrl = CType(teamProjectCollection, TfsConnection).Uri.AbsoluteUri
+    workItemUrl = teamProjectCollection.Uri.AbsoluteUri
 
     Return workItemUrl
 
@@ -228,8 +226,7 @@ Public Class TabManager
               End If
 
               Dim tempConfirmationMessage As String = _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE1")
-              Dim tempIntegerVar As Integer = inWorkItem.Links.Count
-              Dim tempWaitingMessage As String = String.Format(tempConfirmationMessage, tempIntegerVar.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
+              Dim tempWaitingMessage As String = String.Format(tempConfirmationMessage, inWorkItem.Links.Count.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
 
               Dim tempResult As DialogResult = MessageBox.Show(tempWaitingMessage, "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
               If (tempResult = DialogResult.No) Then
@@ -935,7 +932,7 @@ Public Class TabManager
     ' The collection and project come from _activeDocument. The source item is _workItem, which
     ' is set through WorkItemDatasource.
     If _activeDocument Is Nothing Then Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
-    Dim originalProject As TfsTeamProjectCollection = CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection
+    Dim originalProject As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
     Dim newWorkItem As WorkItemDocument = Nothing
 
     duplicateDoorsLink = False
@@ -947,7 +944,7 @@ Public Class TabManager
 
     Try
 
-      newWorkItem = GetDocumentService().CreateWorkItem(originalProject, CType(_activeDocument, IWorkItemTrackingDocument).TeamProject, _workItem.Type.Name, Me)
+      newWorkItem = GetDocumentService().CreateWorkItem(originalProject, _activeDocument.TeamProject, _workItem.Type.Name, Me)
 
       If Not (newWorkItem.IsLoaded) Then
         newWorkItem.Load()
@@ -1068,8 +1065,7 @@ Public Class TabManager
 
     Dim tempMessage As String = _addinManager.GetString("COPYDOORSLINKTOWORKITEMMESSAGE3")
 
-    Dim tempIntegerVar As Integer = sourceWorkItem.Links.Count
-    Dim tempConfirmationMessage As String = String.Format(tempMessage, tempIntegerVar.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
+    Dim tempConfirmationMessage As String = String.Format(tempMessage, sourceWorkItem.Links.Count.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
 
     tempResponse = MessageBox.Show(tempConfirmationMessage, "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
     ' Declining returns False with the same sentinel.
