@@ -187,12 +187,12 @@ Public Class TabManager
   Public Function SynchronizeWorkItem(ByVal inWorkItem As WorkItem, ByVal IsFirstTime As Boolean) As Boolean
     Dim tempResults As Boolean = False
     Dim tempMessage As String = String.Empty
-    Dim superSynchDocument As Boolean = False
+    Dim linkSynchronized As Boolean = False
     Dim docService As DocumentService
     Dim tempLink As Link
-    Dim doorsTimeSpent As Double = 0
     Dim tfsTimeSpent As Double = 0
-    Dim dxlError As Integer
+    Dim doorsTimeSpent As Double = 0
+    Dim slashPosition As Integer
     Dim tempMsg As New StringBuilder
     Dim tempCount As Integer = 0
 
@@ -201,7 +201,7 @@ Public Class TabManager
 
     Dim tempProjectCollection As Microsoft.TeamFoundation.Client.TfsTeamProjectCollection
 
-    Dim workItemurl As String = String.Empty
+    Dim doorsUrl As String = String.Empty
     Dim tfsWorkItemUrl As String = String.Empty
 
     Dim failedOrSuccessful As String = _addinManager.GetString("FAILEDMESSAGE")
@@ -265,15 +265,15 @@ Public Class TabManager
                   ' The timers are reset per link, so each linked item receives only its own
                   ' timing.
                   timeSpentAtTFS = Nothing
-                  doorsTimeSpent = 0
-                  timeSpentAtDoors = Nothing
                   tfsTimeSpent = 0
+                  timeSpentAtDoors = Nothing
+                  doorsTimeSpent = 0
                   tempLink = New Link
                   tempLink.Initalize(tempWorkItem, outLink, Me.DoorsClass, tempMessage)
 
-                  workItemurl = tempLink.GetTargetUrl()
+                  doorsUrl = tempLink.GetTargetUrl()
 
-                  If (Utils.IsDOORSUrl(workItemurl)) Then
+                  If (Utils.IsDOORSUrl(doorsUrl)) Then
                       Try
                           If (Me._isCancelPressed) Then
                               Exit For
@@ -284,8 +284,8 @@ Public Class TabManager
                           ' skipped, but registration and the timing fields still run.
                           If (Utils.IsDOORSUrl(Utils.GetLinkUrl(outLink))) Then
                               Try
-                                  superSynchDocument = tempLink.SynchronizeLink(docService, tempProjectCollection, tempMessage, outError, tempMsg, failedOrSuccessful, timeSpentAtDoors, timeSpentAtTFS)
-                                  If Not (superSynchDocument) Then
+                                  linkSynchronized = tempLink.SynchronizeLink(docService, tempProjectCollection, tempMessage, outError, tempMsg, failedOrSuccessful, timeSpentAtDoors, timeSpentAtTFS)
+                                  If Not (linkSynchronized) Then
                                       If (tempMessage.Length > 0) Then
                                           _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, tempMessage)
                                           ' The exact, case-sensitive text "Could Not Connect To
@@ -300,7 +300,7 @@ Public Class TabManager
                                       failedCount = failedCount + 1
                                       ' Each failed link's URL and work item id are collected
                                       ' here. The text is traced only when every link failed.
-                                      If (tempMsg.Length > 0 Or failedCount > 0) Then tempMsg.Append("Synchronization is not completed for link : " & workItemurl & " of Workitem Id : " & Convert.ToString(tempWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
+                                      If (tempMsg.Length > 0 Or failedCount > 0) Then tempMsg.Append("Synchronization is not completed for link : " & doorsUrl & " of Workitem Id : " & Convert.ToString(tempWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                   End If
                               Catch addinexcep As TFS_DOORS_addin.AddinException
                                   Throw addinexcep
@@ -347,7 +347,7 @@ Public Class TabManager
                               ' "/Alpha/_workItems#id=42&_a=edit".
                               tfsWorkItemUrl = GetWorkItemUrl(tempWorkItem) & "/" & tempWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(tempWorkItem.Id) & "&_a=edit"
                               startTime = Now
-                              DoorsClass.CreateWorkItemLink(workItemurl, tempWorkItem, tfsWorkItemUrl, 1, tempSeries, tempMessage)
+                              DoorsClass.CreateWorkItemLink(doorsUrl, tempWorkItem, tfsWorkItemUrl, 1, tempSeries, tempMessage)
                               ' This adds the registration call to whatever DOORS time the link
                               ' already holds.
                               timeSpentAtDoors = timeSpentAtDoors + Now.Subtract(startTime)
@@ -371,32 +371,32 @@ Public Class TabManager
                           ' A TimeSpan compared with Nothing is compared with TimeSpan.Zero, so
                           ' these checks skip only zero durations.
                           If (Not timeSpentAtTFS.Equals(Nothing)) Then
-                              doorsTimeSpent = timeSpentAtTFS.TotalMinutes
+                              tfsTimeSpent = timeSpentAtTFS.TotalMinutes
                           End If
                           If (Not timeSpentAtDoors.Equals(Nothing)) Then
-                              ' doorsTimeSpent receives the TFS minutes and tfsTimeSpent the
+                              ' tfsTimeSpent receives the TFS minutes and doorsTimeSpent the
                               ' DOORS minutes. The field writes below depend on this pairing, so
                               ' each percentage is shown next to its own span.
-                              tfsTimeSpent = timeSpentAtDoors.TotalMinutes
+                              doorsTimeSpent = timeSpentAtDoors.TotalMinutes
                           End If
 
-                          Dim combinedtTimeSpent As Double = doorsTimeSpent + tfsTimeSpent
-                          Dim doorsTimeSpentPercentage As Double = 0
+                          Dim combinedtTimeSpent As Double = tfsTimeSpent + doorsTimeSpent
                           Dim tfsTimeSpentPercentage As Double = 0
+                          Dim doorsTimeSpentPercentage As Double = 0
 
                           ' A share is divided out only when its own minutes are above zero, so
                           ' combinedtTimeSpent is never zero at the division. When both spans
                           ' are zero, both shares stay 0. Example: 3 minutes at DOORS and 1 at
                           ' TFS give 75 and 25.
-                          If (doorsTimeSpent > 0) Then
-                              doorsTimeSpentPercentage = Math.Round(((doorsTimeSpent / combinedtTimeSpent) * 100), 2)
-                          Else
-                              doorsTimeSpentPercentage = 0
-                          End If
                           If (tfsTimeSpent > 0) Then
                               tfsTimeSpentPercentage = Math.Round(((tfsTimeSpent / combinedtTimeSpent) * 100), 2)
                           Else
                               tfsTimeSpentPercentage = 0
+                          End If
+                          If (doorsTimeSpent > 0) Then
+                              doorsTimeSpentPercentage = Math.Round(((doorsTimeSpent / combinedtTimeSpent) * 100), 2)
+                          Else
+                              doorsTimeSpentPercentage = 0
                           End If
 
                           Dim tempStr As String = outLink.Comment
@@ -406,8 +406,8 @@ Public Class TabManager
                           ' slash, LastIndexOf gives -1 and the whole comment is parsed.
                           ' Non-numeric text makes Convert.ToInt32 throw, and the catch below
                           ' turns that into SYNCHRONIZEWORKITEMERROR4, which ends the run.
-                          dxlError = tempStr.LastIndexOf("/"c) ' look for the last slash
-                          tempStr = tempStr.Substring(dxlError + 1, tempStr.Length - dxlError - 1)
+                          slashPosition = tempStr.LastIndexOf("/"c) ' look for the last slash
+                          tempStr = tempStr.Substring(slashPosition + 1, tempStr.Length - slashPosition - 1)
 
                           Dim tempInt As Integer
                           tempInt = Convert.ToInt32(tempStr) ' work item id
@@ -424,8 +424,8 @@ Public Class TabManager
                                   ' The value reads "<share>% (hh:mm:ss:ff)". For example, a 75%
                                   ' share of a 3-minute span gives "75% (00:03:00:00)". hh is
                                   ' the Hours component, so whole days are not shown.
-                                  tempitem.Fields("Time Spent At DOORS").Value = Convert.ToString(tfsTimeSpentPercentage) & "% (" & timeSpentAtDoors.ToString("hh\:mm\:ss\:ff") & ")"
-                                  tempitem.Fields("Time Spent At TFS").Value = Convert.ToString(doorsTimeSpentPercentage) & "% (" & timeSpentAtTFS.ToString("hh\:mm\:ss\:ff") & ")"
+                                  tempitem.Fields("Time Spent At DOORS").Value = Convert.ToString(doorsTimeSpentPercentage) & "% (" & timeSpentAtDoors.ToString("hh\:mm\:ss\:ff") & ")"
+                                  tempitem.Fields("Time Spent At TFS").Value = Convert.ToString(tfsTimeSpentPercentage) & "% (" & timeSpentAtTFS.ToString("hh\:mm\:ss\:ff") & ")"
                                   tempitem.Fields("Last Run Status").Value = failedOrSuccessful
                                   ' The date is written in the current culture's format.
                                   tempitem.Fields("Last Run On").Value = Convert.ToString(System.DateTime.Now)
@@ -452,7 +452,7 @@ Public Class TabManager
                           Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.DOORS_NOT_CONNECTED, _addinManager.GetString("SYNCHRONIZEWORKITEMERROR4"))
                       End Try
                   Else
-                      _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.INVALIDDOORSURL & workItemurl)
+                      _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.INVALIDDOORSURL & doorsUrl)
                   End If
 
                   Application.DoEvents()
@@ -483,7 +483,7 @@ Public Class TabManager
 
               ' The result reflects only the last SynchronizeLink call made. It is False when no
               ' DOORS link was synchronized.
-              tempResults = superSynchDocument
+              tempResults = linkSynchronized
 
           Catch addinExcp As TFS_DOORS_addin.AddinException
               Throw addinExcp
