@@ -91,12 +91,12 @@ Public Class TabManager
 
   Private Function ParseDoorsUrlInformation(ByVal urlInformation As String) As Collection
 
-    Dim regularExpression As String
+    Dim segment As String
     Dim urlInformationArray As String()
 
     Dim tempColl As Collection = New Collection
     urlInformationArray = Nothing
-    regularExpression = Nothing
+    segment = Nothing
 
     Try
       ' "::::" contains no regex metacharacters, so Split cuts at that literal text. Empty
@@ -104,9 +104,9 @@ Public Class TabManager
       ' yields "a" and "b". A Nothing input makes Split throw, which is reported as
       ' DOORSINFORAMATIONMESSAGE.
       urlInformationArray = Regex.Split(urlInformation, "::::")
-      For Each regularExpression In urlInformationArray
-        If Not (regularExpression.Equals("")) Then
-          tempColl.Add(regularExpression)
+      For Each segment In urlInformationArray
+        If Not (segment.Equals("")) Then
+          tempColl.Add(segment)
         End If
       Next
 
@@ -616,15 +616,15 @@ Public Class TabManager
     Dim doorsUri As String = String.Empty
     Dim tempMessage As String = String.Empty
 
-    Dim workItemIDUri As String
-    Dim tempWorkItemUrls As Collection = Nothing
+    Dim droppedUrl As String
+    Dim droppedUrls As Collection = Nothing
 
     Dim workItem As WorkItem = Nothing
 
     Dim workItemTestUrl As String = String.Empty
 
     tempReponse = False
-    workItemIDUri = Nothing
+    droppedUrl = Nothing
 
 
     workItem = Me.WorkItemDatasource
@@ -633,17 +633,17 @@ Public Class TabManager
 
               doorsUri = eventArgs.Data.GetData(DataFormats.OemText)
 
-              tempWorkItemUrls = ParseDoorsUrlInformation(doorsUri)
+              droppedUrls = ParseDoorsUrlInformation(doorsUri)
 
               eventArgs.Data.SetData(workItem.Uri.AbsoluteUri)
               Cursor.Current = Cursors.WaitCursor
               ' Each segment is handled on its own. A non-DOORS segment shows a message and the
               ' rest continue.
-              For Each workItemIDUri In tempWorkItemUrls
+              For Each droppedUrl In droppedUrls
                   _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.RECEIVEDURI & " " & doorsUri)
-                  If (Utils.IsDOORSUrl(workItemIDUri)) Then
+                  If (Utils.IsDOORSUrl(droppedUrl)) Then
 
-                      If (createWitLinkAfterDragDrop(workItem, workItemIDUri, False, tempMessage)) Then
+                      If (createWitLinkAfterDragDrop(workItem, droppedUrl, False, tempMessage)) Then
 
                           Try
                               ' The work item is saved before DOORS receives its URL, because an
@@ -653,7 +653,7 @@ Public Class TabManager
                               workItemTestUrl = GetWorkItemUrl(workItem) & "/" & workItem.Project.Name & "/_workItems#id=" & Convert.ToString(workItem.Id) & "&_a=edit"
                               ' tempReponse becomes True once at least one registration in DOORS
                               ' succeeds.
-                              If (DoorsClass.CreateWorkItemLink(workItemIDUri, workItem, workItemTestUrl, 0, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, tempMessage)) Then
+                              If (DoorsClass.CreateWorkItemLink(droppedUrl, workItem, workItemTestUrl, 0, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, tempMessage)) Then
                                   tempReponse = True
                               Else
                                   _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, tempMessage)
@@ -670,7 +670,7 @@ Public Class TabManager
                           End Try
                       End If
                   Else
-                      MessageBox.Show(_addinManager.GetString("DODROPMESSAGE2") & vbCrLf & workItemIDUri, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                      MessageBox.Show(_addinManager.GetString("DODROPMESSAGE2") & vbCrLf & droppedUrl, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                   End If
               Next
 
@@ -732,7 +732,7 @@ Public Class TabManager
     ' Every failure here, including the connection check and a root without a URL attribute, is
     ' rethrown as DOORS_NOT_RUNNING with the GETDROPPEDDOORSURLERROR text.
     Try
-      Dim tempWorkItemUri As String = String.Empty
+      Dim doorsUrl As String = String.Empty
 
       Dim xmlDocument As System.Xml.XmlDocument = New XmlDocument
       ' With XmlResolver set to Nothing, LoadXml fetches no external DTD or entity.
@@ -748,9 +748,9 @@ Public Class TabManager
 
       xmlDocument.LoadXml(doorsInfo)
 
-      tempWorkItemUri = xmlDocument.DocumentElement.Attributes("URL").Value.ToString()
+      doorsUrl = xmlDocument.DocumentElement.Attributes("URL").Value.ToString()
 
-      Return tempWorkItemUri
+      Return doorsUrl
 
     Catch excpDoors As Exception
 
@@ -927,15 +927,15 @@ Public Class TabManager
     Dim tempBuilder As New StringBuilder
     Dim tempResults As DialogResult
     Dim errorMessage As String
-    Dim duplicateDoorsLink As Boolean
+    Dim linksCopied As Boolean
     Dim count As Integer
     ' The collection and project come from _activeDocument. The source item is _workItem, which
     ' is set through WorkItemDatasource.
     If _activeDocument Is Nothing Then Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
-    Dim originalProject As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
+    Dim projectCollection As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
     Dim newWorkItem As WorkItemDocument = Nothing
 
-    duplicateDoorsLink = False
+    linksCopied = False
     count = 0
     errorMessage = String.Empty
     tempResults = DialogResult.None
@@ -944,7 +944,7 @@ Public Class TabManager
 
     Try
 
-      newWorkItem = GetDocumentService().CreateWorkItem(originalProject, _activeDocument.TeamProject, _workItem.Type.Name, Me)
+      newWorkItem = GetDocumentService().CreateWorkItem(projectCollection, _activeDocument.TeamProject, _workItem.Type.Name, Me)
 
       If Not (newWorkItem.IsLoaded) Then
         newWorkItem.Load()
@@ -954,7 +954,7 @@ Public Class TabManager
 
       tempBuilder.Append("Title" & vbCrLf)
 
-      duplicateDoorsLink = CopyDoorsLinksToWorkItem(newWorkItem.Item, _workItem, errorMessage, count)
+      linksCopied = CopyDoorsLinksToWorkItem(newWorkItem.Item, _workItem, errorMessage, count)
 
       ' "No Links Copied." is the sentinel from CopyDoorsLinksToWorkItem. In that case the new
       ' item is not saved here and is only released below.
@@ -965,7 +965,7 @@ Public Class TabManager
 
       ' False means no DOORS link was copied, and the user decides whether to save the item
       ' anyway.
-      If Not (duplicateDoorsLink) Then
+      If Not (linksCopied) Then
         tempResults = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If (tempResults.Equals(DialogResult.No)) Then
           errorMessage = _addinManager.GetString("COPYWORKITEMERROR1")
@@ -1032,7 +1032,7 @@ Public Class TabManager
                                            ByRef errorMessage As String, ByRef count As Integer) As Boolean
     Dim tempResult As Boolean = False
     Dim tempLink As Link
-    Dim workItemUrl As String
+    Dim doorsUrl As String
     Dim doorsInfo As String
     Dim xmlDocument As System.Xml.XmlDocument
     Dim attributes As System.Xml.XmlAttributeCollection
@@ -1082,9 +1082,9 @@ Public Class TabManager
               tempLink = New Link
               tempLink.Initalize(sourceWorkItem, tempOutLink, Me.DoorsClass, errorMessage)
 
-              workItemUrl = tempLink.GetTargetUrl() ' That mean this should be URL
-              If (Utils.IsDOORSUrl(workItemUrl)) Then
-                  doorsInfo = DoorsClass.GetRequirementInfo(workItemUrl, 2, errorMessage)
+              doorsUrl = tempLink.GetTargetUrl() ' That mean this should be URL
+              If (Utils.IsDOORSUrl(doorsUrl)) Then
+                  doorsInfo = DoorsClass.GetRequirementInfo(doorsUrl, 2, errorMessage)
                   ' Errors other than a lost connection skip just this link.
                   If (errorMessage.Length > 0) Then
                       If (errorMessage.Equals("Could Not Connect To DOORS")) Then
@@ -1106,7 +1106,7 @@ Public Class TabManager
                           _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, errorMessage)
                       ElseIf (canWriteLink) Then
 
-                          If (CreateWorkItemLink(workItemUrl, destinationWorkItem, xmlDocument, DialogResult.OK, False, errorMessage)) Then
+                          If (CreateWorkItemLink(doorsUrl, destinationWorkItem, xmlDocument, DialogResult.OK, False, errorMessage)) Then
 
                               Try
                                   ' The item is saved first so the URL built below carries its
@@ -1120,7 +1120,7 @@ Public Class TabManager
                               Dim tempWorkItemUrl As String = GetWorkItemUrl(destinationWorkItem) & "/" & destinationWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(destinationWorkItem.Id) & "&_a=edit"
                               ' count and the True result follow only successful registrations
                               ' in DOORS, not links added to the work item.
-                              If (DoorsClass.CreateWorkItemLink(workItemUrl, destinationWorkItem, tempWorkItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
+                              If (DoorsClass.CreateWorkItemLink(doorsUrl, destinationWorkItem, tempWorkItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
                                   tempResult = True
                                   count = count + 1
 
