@@ -30,13 +30,11 @@ Public Class TabManager
   ' --------------------------------------------------------------------------------
 
   Public Sub New()
-    Dim tempDoorsClass As DOORS = Nothing
     ' _doors is assigned only after DOORS construction succeeds. A failure is logged and raised
     ' as DOORS_NOT_CONNECTED, so construction never completes without one.
     Try
       ' Create DOORS object
-      tempDoorsClass = New DOORS
-      _doors = tempDoorsClass
+      _doors = New DOORS
     Catch excp As Exception
       _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.OBJECTCREATIONERROR)
       Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.DOORS_NOT_CONNECTED, _addinManager.GetString("DOORSOBJECTERROR"))
@@ -66,7 +64,7 @@ Public Class TabManager
     ' Only handle work item tracking documents.
     If TypeOf (eventArgs.Document) Is IWorkItemTrackingDocument Then
 
-      document = CType(eventArgs.Document, IWorkItemTrackingDocument)
+      document = eventArgs.Document
 
       _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.SELECTIONCHANGED1 & " " & document.CanonicalId)
 
@@ -93,12 +91,12 @@ Public Class TabManager
 
   Private Function ParseDoorsUrlInformation(ByVal urlInformation As String) As Collection
 
-    Dim regularExpression As String
+    Dim segment As String
     Dim urlInformationArray As String()
 
     Dim tempColl As Collection = New Collection
     urlInformationArray = Nothing
-    regularExpression = Nothing
+    segment = Nothing
 
     Try
       ' "::::" contains no regex metacharacters, so Split cuts at that literal text. Empty
@@ -106,9 +104,9 @@ Public Class TabManager
       ' yields "a" and "b". A Nothing input makes Split throw, which is reported as
       ' DOORSINFORAMATIONMESSAGE.
       urlInformationArray = Regex.Split(urlInformation, "::::")
-      For Each regularExpression In urlInformationArray
-        If Not (regularExpression.Equals("")) Then
-          tempColl.Add(regularExpression)
+      For Each segment In urlInformationArray
+        If Not (segment.Equals("")) Then
+          tempColl.Add(segment)
         End If
       Next
 
@@ -127,14 +125,13 @@ Public Class TabManager
   ' Return the URL of the team project collection of the work item.
   Private Function GetWorkItemUrl(ByVal workItem As WorkItem) As String
 
-    Dim workItemRevision As Integer = 0
     Dim teamProjectCollection As Microsoft.TeamFoundation.Client.TfsTeamProjectCollection = Nothing
 
     Dim workItemUrl As String = String.Empty
 
     ' Only the collection URI is returned. Callers append the project and the id.
     teamProjectCollection = workItem.Store.TeamProjectCollection
-    workItemUrl = CType(teamProjectCollection, TfsConnection).Uri.AbsoluteUri
+    workItemUrl = teamProjectCollection.Uri.AbsoluteUri
 
     Return workItemUrl
 
@@ -190,12 +187,12 @@ Public Class TabManager
   Public Function SynchronizeWorkItem(ByVal inWorkItem As WorkItem, ByVal IsFirstTime As Boolean) As Boolean
     Dim tempResults As Boolean = False
     Dim tempMessage As String = String.Empty
-    Dim superSynchDocument As Boolean = False
+    Dim linkSynchronized As Boolean = False
     Dim docService As DocumentService
     Dim tempLink As Link
-    Dim doorsTimeSpent As Double = 0
     Dim tfsTimeSpent As Double = 0
-    Dim dxlError As Integer
+    Dim doorsTimeSpent As Double = 0
+    Dim slashPosition As Integer
     Dim tempMsg As New StringBuilder
     Dim tempCount As Integer = 0
 
@@ -204,7 +201,7 @@ Public Class TabManager
 
     Dim tempProjectCollection As Microsoft.TeamFoundation.Client.TfsTeamProjectCollection
 
-    Dim workItemurl As String = String.Empty
+    Dim doorsUrl As String = String.Empty
     Dim tfsWorkItemUrl As String = String.Empty
 
     Dim failedOrSuccessful As String = _addinManager.GetString("FAILEDMESSAGE")
@@ -229,8 +226,7 @@ Public Class TabManager
               End If
 
               Dim tempConfirmationMessage As String = _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE1")
-              Dim tempIntegerVar As Integer = inWorkItem.Links.Count
-              Dim tempWaitingMessage As String = String.Format(tempConfirmationMessage, tempIntegerVar.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
+              Dim tempWaitingMessage As String = String.Format(tempConfirmationMessage, inWorkItem.Links.Count.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
 
               Dim tempResult As DialogResult = MessageBox.Show(tempWaitingMessage, "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
               If (tempResult = DialogResult.No) Then
@@ -269,15 +265,15 @@ Public Class TabManager
                   ' The timers are reset per link, so each linked item receives only its own
                   ' timing.
                   timeSpentAtTFS = Nothing
-                  doorsTimeSpent = 0
-                  timeSpentAtDoors = Nothing
                   tfsTimeSpent = 0
+                  timeSpentAtDoors = Nothing
+                  doorsTimeSpent = 0
                   tempLink = New Link
                   tempLink.Initalize(tempWorkItem, outLink, Me.DoorsClass, tempMessage)
 
-                  workItemurl = tempLink.GetTargetUrl()
+                  doorsUrl = tempLink.GetTargetUrl()
 
-                  If (Utils.IsDOORSUrl(workItemurl)) Then
+                  If (Utils.IsDOORSUrl(doorsUrl)) Then
                       Try
                           If (Me._isCancelPressed) Then
                               Exit For
@@ -288,8 +284,8 @@ Public Class TabManager
                           ' skipped, but registration and the timing fields still run.
                           If (Utils.IsDOORSUrl(Utils.GetLinkUrl(outLink))) Then
                               Try
-                                  superSynchDocument = tempLink.SynchronizeLink(docService, tempProjectCollection, tempMessage, outError, tempMsg, failedOrSuccessful, timeSpentAtDoors, timeSpentAtTFS)
-                                  If Not (superSynchDocument) Then
+                                  linkSynchronized = tempLink.SynchronizeLink(docService, tempProjectCollection, tempMessage, outError, tempMsg, failedOrSuccessful, timeSpentAtDoors, timeSpentAtTFS)
+                                  If Not (linkSynchronized) Then
                                       If (tempMessage.Length > 0) Then
                                           _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, tempMessage)
                                           ' The exact, case-sensitive text "Could Not Connect To
@@ -304,7 +300,7 @@ Public Class TabManager
                                       failedCount = failedCount + 1
                                       ' Each failed link's URL and work item id are collected
                                       ' here. The text is traced only when every link failed.
-                                      If (tempMsg.Length > 0 Or failedCount > 0) Then tempMsg.Append("Synchronization is not completed for link : " & workItemurl & " of Workitem Id : " & Convert.ToString(tempWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
+                                      If (tempMsg.Length > 0 Or failedCount > 0) Then tempMsg.Append("Synchronization is not completed for link : " & doorsUrl & " of Workitem Id : " & Convert.ToString(tempWorkItem.Id)).Append(vbCrLf).Append(vbCrLf)
                                   End If
                               Catch addinexcep As TFS_DOORS_addin.AddinException
                                   Throw addinexcep
@@ -351,7 +347,7 @@ Public Class TabManager
                               ' "/Alpha/_workItems#id=42&_a=edit".
                               tfsWorkItemUrl = GetWorkItemUrl(tempWorkItem) & "/" & tempWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(tempWorkItem.Id) & "&_a=edit"
                               startTime = Now
-                              DoorsClass.CreateWorkItemLink(workItemurl, tempWorkItem, tfsWorkItemUrl, 1, tempSeries, tempMessage)
+                              DoorsClass.CreateWorkItemLink(doorsUrl, tempWorkItem, tfsWorkItemUrl, 1, tempSeries, tempMessage)
                               ' This adds the registration call to whatever DOORS time the link
                               ' already holds.
                               timeSpentAtDoors = timeSpentAtDoors + Now.Subtract(startTime)
@@ -375,32 +371,32 @@ Public Class TabManager
                           ' A TimeSpan compared with Nothing is compared with TimeSpan.Zero, so
                           ' these checks skip only zero durations.
                           If (Not timeSpentAtTFS.Equals(Nothing)) Then
-                              doorsTimeSpent = timeSpentAtTFS.TotalMinutes
+                              tfsTimeSpent = timeSpentAtTFS.TotalMinutes
                           End If
                           If (Not timeSpentAtDoors.Equals(Nothing)) Then
-                              ' doorsTimeSpent receives the TFS minutes and tfsTimeSpent the
+                              ' tfsTimeSpent receives the TFS minutes and doorsTimeSpent the
                               ' DOORS minutes. The field writes below depend on this pairing, so
                               ' each percentage is shown next to its own span.
-                              tfsTimeSpent = timeSpentAtDoors.TotalMinutes
+                              doorsTimeSpent = timeSpentAtDoors.TotalMinutes
                           End If
 
-                          Dim combinedtTimeSpent As Double = doorsTimeSpent + tfsTimeSpent
-                          Dim doorsTimeSpentPercentage As Double = 0
+                          Dim combinedtTimeSpent As Double = tfsTimeSpent + doorsTimeSpent
                           Dim tfsTimeSpentPercentage As Double = 0
+                          Dim doorsTimeSpentPercentage As Double = 0
 
                           ' A share is divided out only when its own minutes are above zero, so
                           ' combinedtTimeSpent is never zero at the division. When both spans
                           ' are zero, both shares stay 0. Example: 3 minutes at DOORS and 1 at
                           ' TFS give 75 and 25.
-                          If (doorsTimeSpent > 0) Then
-                              doorsTimeSpentPercentage = Math.Round(((doorsTimeSpent / combinedtTimeSpent) * 100), 2)
-                          Else
-                              doorsTimeSpentPercentage = 0
-                          End If
                           If (tfsTimeSpent > 0) Then
                               tfsTimeSpentPercentage = Math.Round(((tfsTimeSpent / combinedtTimeSpent) * 100), 2)
                           Else
                               tfsTimeSpentPercentage = 0
+                          End If
+                          If (doorsTimeSpent > 0) Then
+                              doorsTimeSpentPercentage = Math.Round(((doorsTimeSpent / combinedtTimeSpent) * 100), 2)
+                          Else
+                              doorsTimeSpentPercentage = 0
                           End If
 
                           Dim tempStr As String = outLink.Comment
@@ -410,8 +406,8 @@ Public Class TabManager
                           ' slash, LastIndexOf gives -1 and the whole comment is parsed.
                           ' Non-numeric text makes Convert.ToInt32 throw, and the catch below
                           ' turns that into SYNCHRONIZEWORKITEMERROR4, which ends the run.
-                          dxlError = tempStr.LastIndexOf("/"c) ' look for the last slash
-                          tempStr = tempStr.Substring(dxlError + 1, tempStr.Length - dxlError - 1)
+                          slashPosition = tempStr.LastIndexOf("/"c) ' look for the last slash
+                          tempStr = tempStr.Substring(slashPosition + 1, tempStr.Length - slashPosition - 1)
 
                           Dim tempInt As Integer
                           tempInt = Convert.ToInt32(tempStr) ' work item id
@@ -428,8 +424,8 @@ Public Class TabManager
                                   ' The value reads "<share>% (hh:mm:ss:ff)". For example, a 75%
                                   ' share of a 3-minute span gives "75% (00:03:00:00)". hh is
                                   ' the Hours component, so whole days are not shown.
-                                  tempitem.Fields("Time Spent At DOORS").Value = Convert.ToString(tfsTimeSpentPercentage) & "% (" & timeSpentAtDoors.ToString("hh\:mm\:ss\:ff") & ")"
-                                  tempitem.Fields("Time Spent At TFS").Value = Convert.ToString(doorsTimeSpentPercentage) & "% (" & timeSpentAtTFS.ToString("hh\:mm\:ss\:ff") & ")"
+                                  tempitem.Fields("Time Spent At DOORS").Value = Convert.ToString(doorsTimeSpentPercentage) & "% (" & timeSpentAtDoors.ToString("hh\:mm\:ss\:ff") & ")"
+                                  tempitem.Fields("Time Spent At TFS").Value = Convert.ToString(tfsTimeSpentPercentage) & "% (" & timeSpentAtTFS.ToString("hh\:mm\:ss\:ff") & ")"
                                   tempitem.Fields("Last Run Status").Value = failedOrSuccessful
                                   ' The date is written in the current culture's format.
                                   tempitem.Fields("Last Run On").Value = Convert.ToString(System.DateTime.Now)
@@ -456,7 +452,7 @@ Public Class TabManager
                           Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.DOORS_NOT_CONNECTED, _addinManager.GetString("SYNCHRONIZEWORKITEMERROR4"))
                       End Try
                   Else
-                      _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.INVALIDDOORSURL & workItemurl)
+                      _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.INVALIDDOORSURL & doorsUrl)
                   End If
 
                   Application.DoEvents()
@@ -487,7 +483,7 @@ Public Class TabManager
 
               ' The result reflects only the last SynchronizeLink call made. It is False when no
               ' DOORS link was synchronized.
-              tempResults = superSynchDocument
+              tempResults = linkSynchronized
 
           Catch addinExcp As TFS_DOORS_addin.AddinException
               Throw addinExcp
@@ -503,11 +499,8 @@ Public Class TabManager
                                      ByRef supression As Boolean, ByRef errorMessage As String) As Boolean
 
     Dim tempResult As Boolean = False
-    Dim pos As Integer = 0
-    Dim tempMessage As String = String.Empty
     Dim count As Integer = 0
     Dim tempWorkItem As WorkItem = Nothing
-    Dim tempLink As Link = Nothing
     Dim tempResponse As DialogResult = DialogResult.None
     Dim message As String = String.Empty
 
@@ -620,21 +613,18 @@ Public Class TabManager
 
   Public Function DoDrop(ByVal sender As Object, ByVal eventArgs As DragEventArgs) As Boolean
     Dim tempReponse As Boolean
-    Dim tempUri As String = String.Empty
     Dim doorsUri As String = String.Empty
     Dim tempMessage As String = String.Empty
 
-    Dim workItemIDUri As String
-    Dim tempWorkItemUrls As Collection = Nothing
+    Dim droppedUrl As String
+    Dim droppedUrls As Collection = Nothing
 
     Dim workItem As WorkItem = Nothing
 
     Dim workItemTestUrl As String = String.Empty
 
-    Dim outlinkComment As String = Nothing
-
     tempReponse = False
-    workItemIDUri = Nothing
+    droppedUrl = Nothing
 
 
     workItem = Me.WorkItemDatasource
@@ -643,17 +633,17 @@ Public Class TabManager
 
               doorsUri = eventArgs.Data.GetData(DataFormats.OemText)
 
-              tempWorkItemUrls = ParseDoorsUrlInformation(doorsUri)
+              droppedUrls = ParseDoorsUrlInformation(doorsUri)
 
               eventArgs.Data.SetData(workItem.Uri.AbsoluteUri)
               Cursor.Current = Cursors.WaitCursor
               ' Each segment is handled on its own. A non-DOORS segment shows a message and the
               ' rest continue.
-              For Each workItemIDUri In tempWorkItemUrls
+              For Each droppedUrl In droppedUrls
                   _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.RECEIVEDURI & " " & doorsUri)
-                  If (Utils.IsDOORSUrl(workItemIDUri)) Then
+                  If (Utils.IsDOORSUrl(droppedUrl)) Then
 
-                      If (createWitLinkAfterDragDrop(workItem, workItemIDUri, False, tempMessage)) Then
+                      If (createWitLinkAfterDragDrop(workItem, droppedUrl, False, tempMessage)) Then
 
                           Try
                               ' The work item is saved before DOORS receives its URL, because an
@@ -663,7 +653,7 @@ Public Class TabManager
                               workItemTestUrl = GetWorkItemUrl(workItem) & "/" & workItem.Project.Name & "/_workItems#id=" & Convert.ToString(workItem.Id) & "&_a=edit"
                               ' tempReponse becomes True once at least one registration in DOORS
                               ' succeeds.
-                              If (DoorsClass.CreateWorkItemLink(workItemIDUri, workItem, workItemTestUrl, 0, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, tempMessage)) Then
+                              If (DoorsClass.CreateWorkItemLink(droppedUrl, workItem, workItemTestUrl, 0, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, tempMessage)) Then
                                   tempReponse = True
                               Else
                                   _addinManager.WriteErrorLogMessage(System.Reflection.MethodBase.GetCurrentMethod, tempMessage)
@@ -680,7 +670,7 @@ Public Class TabManager
                           End Try
                       End If
                   Else
-                      MessageBox.Show(_addinManager.GetString("DODROPMESSAGE2") & vbCrLf & workItemIDUri, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                      MessageBox.Show(_addinManager.GetString("DODROPMESSAGE2") & vbCrLf & droppedUrl, "DOORS TFS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                   End If
               Next
 
@@ -742,7 +732,7 @@ Public Class TabManager
     ' Every failure here, including the connection check and a root without a URL attribute, is
     ' rethrown as DOORS_NOT_RUNNING with the GETDROPPEDDOORSURLERROR text.
     Try
-      Dim tempWorkItemUri As String = String.Empty
+      Dim doorsUrl As String = String.Empty
 
       Dim xmlDocument As System.Xml.XmlDocument = New XmlDocument
       ' With XmlResolver set to Nothing, LoadXml fetches no external DTD or entity.
@@ -758,9 +748,9 @@ Public Class TabManager
 
       xmlDocument.LoadXml(doorsInfo)
 
-      tempWorkItemUri = xmlDocument.DocumentElement.Attributes("URL").Value.ToString()
+      doorsUrl = xmlDocument.DocumentElement.Attributes("URL").Value.ToString()
 
-      Return tempWorkItemUri
+      Return doorsUrl
 
     Catch excpDoors As Exception
 
@@ -786,7 +776,6 @@ Public Class TabManager
     Dim deletedObject As Boolean
     Dim configuredDoorsInfo As String = String.Empty
     Dim tempResponse As DialogResult = DialogResult.None
-    Dim counter As Integer = 0
 
     _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, My.Resources.CREATEWITLINKAFTERDRAGDROP & " " & tempWorkItem.Id.ToString() & My.Resources.REV & " " & tempWorkItem.Rev.ToString() & " " & My.Resources.URL & " " & doorsUrl)
 
@@ -890,7 +879,6 @@ Public Class TabManager
 
     ' CreateDOORS Link
     Dim tempResult As Boolean = False
-    Dim pos As Integer = -1
     Dim doorsLink As Link = Nothing
     Dim outUrl As String = String.Empty
 
@@ -939,15 +927,15 @@ Public Class TabManager
     Dim tempBuilder As New StringBuilder
     Dim tempResults As DialogResult
     Dim errorMessage As String
-    Dim duplicateDoorsLink As Boolean
+    Dim linksCopied As Boolean
     Dim count As Integer
     ' The collection and project come from _activeDocument. The source item is _workItem, which
     ' is set through WorkItemDatasource.
     If _activeDocument Is Nothing Then Throw New TFS_DOORS_addin.AddinException(TFS_DOORS_addin.TFS_Doors_ErrorCode.WorkItemDocumentException, _addinManager.GetString("TFSWITDOCERROR"))
-    Dim originalProject As TfsTeamProjectCollection = CType(_activeDocument, IWorkItemTrackingDocument).TeamProjectCollection
+    Dim projectCollection As TfsTeamProjectCollection = _activeDocument.TeamProjectCollection
     Dim newWorkItem As WorkItemDocument = Nothing
 
-    duplicateDoorsLink = False
+    linksCopied = False
     count = 0
     errorMessage = String.Empty
     tempResults = DialogResult.None
@@ -956,7 +944,7 @@ Public Class TabManager
 
     Try
 
-      newWorkItem = GetDocumentService().CreateWorkItem(originalProject, CType(_activeDocument, IWorkItemTrackingDocument).TeamProject, _workItem.Type.Name, Me)
+      newWorkItem = GetDocumentService().CreateWorkItem(projectCollection, _activeDocument.TeamProject, _workItem.Type.Name, Me)
 
       If Not (newWorkItem.IsLoaded) Then
         newWorkItem.Load()
@@ -966,7 +954,7 @@ Public Class TabManager
 
       tempBuilder.Append("Title" & vbCrLf)
 
-      duplicateDoorsLink = CopyDoorsLinksToWorkItem(newWorkItem.Item, _workItem, errorMessage, count)
+      linksCopied = CopyDoorsLinksToWorkItem(newWorkItem.Item, _workItem, errorMessage, count)
 
       ' "No Links Copied." is the sentinel from CopyDoorsLinksToWorkItem. In that case the new
       ' item is not saved here and is only released below.
@@ -977,7 +965,7 @@ Public Class TabManager
 
       ' False means no DOORS link was copied, and the user decides whether to save the item
       ' anyway.
-      If Not (duplicateDoorsLink) Then
+      If Not (linksCopied) Then
         tempResults = MessageBox.Show(_addinManager.GetString("COPYWORKITEMMESSAGE1"), "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If (tempResults.Equals(DialogResult.No)) Then
           errorMessage = _addinManager.GetString("COPYWORKITEMERROR1")
@@ -1044,32 +1032,24 @@ Public Class TabManager
                                            ByRef errorMessage As String, ByRef count As Integer) As Boolean
     Dim tempResult As Boolean = False
     Dim tempLink As Link
-    Dim workItemUrl As String
+    Dim doorsUrl As String
     Dim doorsInfo As String
     Dim xmlDocument As System.Xml.XmlDocument
     Dim attributes As System.Xml.XmlAttributeCollection
-    Dim createLinkOption As Boolean
     Dim canWriteLink As Boolean
     Dim deletedObject As Boolean
-    Dim mblnSuccess As Boolean
-    Dim errorMesg As String = String.Empty
 
     Dim tempResponse As DialogResult = DialogResult.None
-    Dim configuredDoorsInfo As String = String.Empty
     Dim tempOutLink As Microsoft.TeamFoundation.WorkItemTracking.Client.Link = Nothing
-    Dim doorsInfo2 As String = String.Empty
     Dim tempResponse2 As DialogResult = DialogResult.None
 
     doorsInfo = String.Empty
     xmlDocument = New XmlDocument
     xmlDocument.XmlResolver = Nothing
     attributes = Nothing
-    createLinkOption = False
     canWriteLink = False
     deletedObject = False
-    mblnSuccess = False
     tempLink = Nothing
-    configuredDoorsInfo = String.Empty
 
     ' With no links the result is True whichever answer is given. Only "No" sets the "No Links
     ' Copied." sentinel.
@@ -1085,8 +1065,7 @@ Public Class TabManager
 
     Dim tempMessage As String = _addinManager.GetString("COPYDOORSLINKTOWORKITEMMESSAGE3")
 
-    Dim tempIntegerVar As Integer = sourceWorkItem.Links.Count
-    Dim tempConfirmationMessage As String = String.Format(tempMessage, tempIntegerVar.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
+    Dim tempConfirmationMessage As String = String.Format(tempMessage, sourceWorkItem.Links.Count.ToString()) + vbCrLf + _addinManager.GetString("SYNCHRONIZEWORKITEMMESSAGE4")
 
     tempResponse = MessageBox.Show(tempConfirmationMessage, "DOORS TFS", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
     ' Declining returns False with the same sentinel.
@@ -1103,9 +1082,9 @@ Public Class TabManager
               tempLink = New Link
               tempLink.Initalize(sourceWorkItem, tempOutLink, Me.DoorsClass, errorMessage)
 
-              workItemUrl = tempLink.GetTargetUrl() ' That mean this should be URL
-              If (Utils.IsDOORSUrl(workItemUrl)) Then
-                  doorsInfo = DoorsClass.GetRequirementInfo(workItemUrl, 2, errorMessage)
+              doorsUrl = tempLink.GetTargetUrl() ' That mean this should be URL
+              If (Utils.IsDOORSUrl(doorsUrl)) Then
+                  doorsInfo = DoorsClass.GetRequirementInfo(doorsUrl, 2, errorMessage)
                   ' Errors other than a lost connection skip just this link.
                   If (errorMessage.Length > 0) Then
                       If (errorMessage.Equals("Could Not Connect To DOORS")) Then
@@ -1127,7 +1106,7 @@ Public Class TabManager
                           _addinManager.WriteVerbroseLogMessage(System.Reflection.MethodBase.GetCurrentMethod, errorMessage)
                       ElseIf (canWriteLink) Then
 
-                          If (CreateWorkItemLink(workItemUrl, destinationWorkItem, xmlDocument, DialogResult.OK, False, errorMessage)) Then
+                          If (CreateWorkItemLink(doorsUrl, destinationWorkItem, xmlDocument, DialogResult.OK, False, errorMessage)) Then
 
                               Try
                                   ' The item is saved first so the URL built below carries its
@@ -1141,7 +1120,7 @@ Public Class TabManager
                               Dim tempWorkItemUrl As String = GetWorkItemUrl(destinationWorkItem) & "/" & destinationWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(destinationWorkItem.Id) & "&_a=edit"
                               ' count and the True result follow only successful registrations
                               ' in DOORS, not links added to the work item.
-                              If (DoorsClass.CreateWorkItemLink(workItemUrl, destinationWorkItem, tempWorkItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
+                              If (DoorsClass.CreateWorkItemLink(doorsUrl, destinationWorkItem, tempWorkItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
                                   tempResult = True
                                   count = count + 1
 
