@@ -504,7 +504,7 @@ Public Class Execution
                         doorsStartTime = Now
                         ' Synchronize the link
                         DoorsClass.CreateWorkItemLinkInBatchMode(workItemtask.DoorsLink.GetTargetUrl(), workItem,
-                                                                 GetWorkItemUrl(_tfsUrl) + "/" + workItem.Project.Name + "/_workItems#id=" + Convert.ToString(workItem.Id) + "&_a=edit", 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
+                                                                 GetWorkItemUrl(_tfsUrl) + "/" + workItem.Project.Name + "/_workItems#id=" + Convert.ToString(workItem.Id) + "&_a=edit", DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)
 
                         ' If the scheduler call reported 2 minutes and this DOORS call took 30
                         ' seconds, the DOORS total becomes 2:30.

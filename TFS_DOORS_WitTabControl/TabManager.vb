@@ -347,7 +347,7 @@ Public Class TabManager
                               ' "/Alpha/_workItems#id=42&_a=edit".
                               tfsWorkItemUrl = GetWorkItemUrl(tempWorkItem) & "/" & tempWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(tempWorkItem.Id) & "&_a=edit"
                               startTime = Now
-                              DoorsClass.CreateWorkItemLink(doorsUrl, tempWorkItem, tfsWorkItemUrl, 1, tempSeries, tempMessage)
+                              DoorsClass.CreateWorkItemLink(doorsUrl, tempWorkItem, tfsWorkItemUrl, DOORS.TFS2DRS, tempSeries, tempMessage)
                               ' This adds the registration call to whatever DOORS time the link
                               ' already holds.
                               timeSpentAtDoors = timeSpentAtDoors + Now.Subtract(startTime)
@@ -1120,7 +1120,7 @@ Public Class TabManager
                               Dim tempWorkItemUrl As String = GetWorkItemUrl(destinationWorkItem) & "/" & destinationWorkItem.Project.Name & "/_workItems#id=" & Convert.ToString(destinationWorkItem.Id) & "&_a=edit"
                               ' count and the True result follow only successful registrations
                               ' in DOORS, not links added to the work item.
-                              If (DoorsClass.CreateWorkItemLink(doorsUrl, destinationWorkItem, tempWorkItemUrl, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
+                              If (DoorsClass.CreateWorkItemLink(doorsUrl, destinationWorkItem, tempWorkItemUrl, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorMessage)) Then
                                   tempResult = True
                                   count = count + 1
 

@@ -586,7 +586,7 @@ Partial Public Class DOORSTFS_MenuForm
 
                             ' For project P and ID 42, the URL is the GetWorkItemUrl base followed
                             ' by /P/_workItems#id=42&_a=edit.
-                            If (_addinManager.DoorsClassObject.CreateWorkItemLink(resultMessage, workItem, workItemURL, 1, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorDescription)) Then
+                            If (_addinManager.DoorsClassObject.CreateWorkItemLink(resultMessage, workItem, workItemURL, DOORS.TFS2DRS, DOORS.DRS_SYNCH_SERIES.FirstAndLastInSeries, errorDescription)) Then
                                 'DOORS Work Item Link and Work Item Link was succssfully create so add to the success msg box string
                                 successfulDOORSId = successfulDOORSId + workItem.Id.ToString() + ": " + workItem.Title + vbCrLf
 
